@@ -612,7 +612,7 @@ Public Class DataExplorerForm
             Me.m_pMxDoc.ActiveView.Refresh()
 
             ' Frees the COM cursor at once instead of waiting for garbage collection.
-            If pCursor IsNot Nothing Then System.Runtime.InteropServices.Marshal.FinalReleaseComObject(pCursor)
+            If pCursor IsNot Nothing Then If System.Runtime.InteropServices.Marshal.IsComObject(pCursor) Then System.Runtime.InteropServices.Marshal.FinalReleaseComObject(pCursor)
 
         Catch ex As Exception
         End Try
@@ -646,7 +646,7 @@ Public Class DataExplorerForm
             End If
         Loop
 
-        If Not pCursor Is Nothing Then System.Runtime.InteropServices.Marshal.FinalReleaseComObject(pCursor)
+        If Not pCursor Is Nothing Then If System.Runtime.InteropServices.Marshal.IsComObject(pCursor) Then System.Runtime.InteropServices.Marshal.FinalReleaseComObject(pCursor)
 
         Me.chrtHistogram.AntiAliasing = Dundas.Charting.WinControl.AntiAliasing.Graphics
         Try
@@ -805,8 +805,8 @@ Public Class DataExplorerForm
         varFieldToSample(0) = varValues
         varFieldToSample(1) = varValueCountPair
 
-        If Not pCursor Is Nothing Then System.Runtime.InteropServices.Marshal.FinalReleaseComObject(pCursor)
-        If Not pQueryFilter Is Nothing Then System.Runtime.InteropServices.Marshal.FinalReleaseComObject(pQueryFilter)
+        If Not pCursor Is Nothing Then If System.Runtime.InteropServices.Marshal.IsComObject(pCursor) Then System.Runtime.InteropServices.Marshal.FinalReleaseComObject(pCursor)
+        If Not pQueryFilter Is Nothing Then If System.Runtime.InteropServices.Marshal.IsComObject(pQueryFilter) Then System.Runtime.InteropServices.Marshal.FinalReleaseComObject(pQueryFilter)
 
         Return varFieldToSample
     End Function
@@ -922,11 +922,11 @@ Public Class DataExplorerForm
             End If
         End If
 
-        If Not pDataStatCursor Is Nothing Then System.Runtime.InteropServices.Marshal.FinalReleaseComObject(pDataStatCursor)
-        If Not pSelectionCursor Is Nothing Then System.Runtime.InteropServices.Marshal.FinalReleaseComObject(pSelectionCursor)
+        If Not pDataStatCursor Is Nothing Then If System.Runtime.InteropServices.Marshal.IsComObject(pDataStatCursor) Then System.Runtime.InteropServices.Marshal.FinalReleaseComObject(pDataStatCursor)
+        If Not pSelectionCursor Is Nothing Then If System.Runtime.InteropServices.Marshal.IsComObject(pSelectionCursor) Then System.Runtime.InteropServices.Marshal.FinalReleaseComObject(pSelectionCursor)
         ' The caller's filter is released here too, so a caller must finish with its filter before
         ' passing it in.
-        If Not pQueryFilter Is Nothing Then System.Runtime.InteropServices.Marshal.FinalReleaseComObject(pQueryFilter)
+        If Not pQueryFilter Is Nothing Then If System.Runtime.InteropServices.Marshal.IsComObject(pQueryFilter) Then System.Runtime.InteropServices.Marshal.FinalReleaseComObject(pQueryFilter)
 
 
     End Sub
@@ -1115,8 +1115,8 @@ Public Class DataExplorerForm
         pFSelection.SelectionChanged()
 
         Me.m_pMxDoc.ActiveView.Refresh()
-        If Not pSelSet Is Nothing Then System.Runtime.InteropServices.Marshal.FinalReleaseComObject(pSelSet)
-        If Not pQueryFilter Is Nothing Then System.Runtime.InteropServices.Marshal.FinalReleaseComObject(pQueryFilter)
+        If Not pSelSet Is Nothing Then If System.Runtime.InteropServices.Marshal.IsComObject(pSelSet) Then System.Runtime.InteropServices.Marshal.FinalReleaseComObject(pSelSet)
+        If Not pQueryFilter Is Nothing Then If System.Runtime.InteropServices.Marshal.IsComObject(pQueryFilter) Then System.Runtime.InteropServices.Marshal.FinalReleaseComObject(pQueryFilter)
     End Sub
 
     ''' <summary>
@@ -1153,7 +1153,7 @@ Public Class DataExplorerForm
 
         Dim intNumberOfRows As Integer = pTable.RowCount(pQueryFilter)
 
-        If Not pCursor Is Nothing Then System.Runtime.InteropServices.Marshal.FinalReleaseComObject(pCursor)
+        If Not pCursor Is Nothing Then If System.Runtime.InteropServices.Marshal.IsComObject(pCursor) Then System.Runtime.InteropServices.Marshal.FinalReleaseComObject(pCursor)
 
         If intNumberOfRows = 0 Then
             MsgBox("No records were returned from the query.", MsgBoxStyle.Information, "No Records Returned")

@@ -103,6 +103,7 @@ Public Class ExtendedMessageBox
 
     ''' <summary>Display additional help, if applicable</summary>
     Private Sub btnHelp_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnHelp.Click
+        AppUtil.displayHelp(Me._help)
     End Sub
 
 #End Region

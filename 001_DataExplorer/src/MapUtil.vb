@@ -428,7 +428,7 @@ Public Class MapUtil
 
                 ' FinalReleaseComObject frees the shared runtime wrapper. Any other managed
                 ' reference to this same layer can't be used after this line.
-                System.Runtime.InteropServices.Marshal.FinalReleaseComObject(pFeatLayer)
+                If System.Runtime.InteropServices.Marshal.IsComObject(pFeatLayer) Then System.Runtime.InteropServices.Marshal.FinalReleaseComObject(pFeatLayer)
 
                 Return sTmp
             End If
@@ -559,7 +559,7 @@ Public Class MapUtil
             .AddOutputsToMap = False 'addoutput in my toolbox causes null reference exception
         End With
         gp.Execute(toolName, parameters, Nothing)
-        System.Runtime.InteropServices.Marshal.FinalReleaseComObject(gp)
+        If System.Runtime.InteropServices.Marshal.IsComObject(gp) Then System.Runtime.InteropServices.Marshal.FinalReleaseComObject(gp)
 
     End Sub
 

@@ -83,8 +83,8 @@ Public MustInherit Class AbstractHabitatClassifier
             End With
             pCalculator.Calculate()
 
-            Marshal.FinalReleaseComObject(pCalculator)
-            Marshal.FinalReleaseComObject(pFeatureCursor)
+            If Marshal.IsComObject(pCalculator) Then Marshal.FinalReleaseComObject(pCalculator)
+            If Marshal.IsComObject(pFeatureCursor) Then Marshal.FinalReleaseComObject(pFeatureCursor)
 
             If pPolygon Is Nothing Then
                 Exit Sub
@@ -112,8 +112,8 @@ Public MustInherit Class AbstractHabitatClassifier
             End With
             pCalculator.Calculate()
 
-            Marshal.FinalReleaseComObject(pCalculator)
-            Marshal.FinalReleaseComObject(pFeatureCursor)
+            If Marshal.IsComObject(pCalculator) Then Marshal.FinalReleaseComObject(pCalculator)
+            If Marshal.IsComObject(pFeatureCursor) Then Marshal.FinalReleaseComObject(pFeatureCursor)
         Catch Err As Exception
             Throw New Exception("An error occurred while calculating edge patches because: " & Err.Message, Err)
         End Try
@@ -145,7 +145,7 @@ Public MustInherit Class AbstractHabitatClassifier
                 pFeature = pFeatureCursor.NextFeature()
             Loop
 
-            Marshal.FinalReleaseComObject(pFeatureCursor)
+            If Marshal.IsComObject(pFeatureCursor) Then Marshal.FinalReleaseComObject(pFeatureCursor)
         Catch Err As Exception
             Throw New Exception("An error occurred while deleting under sized habitats", Err)
         End Try
@@ -200,7 +200,7 @@ Public MustInherit Class AbstractHabitatClassifier
                 pFeature = pFeatureCursor.NextFeature
             Loop
 
-            Marshal.FinalReleaseComObject(pFeatureCursor)
+            If Marshal.IsComObject(pFeatureCursor) Then Marshal.FinalReleaseComObject(pFeatureCursor)
 
             Return pTopologicalOperator2
         Catch Err As Exception
@@ -374,7 +374,7 @@ Public MustInherit Class AbstractHabitatClassifier
                 End If
             Loop
 
-            Marshal.FinalReleaseComObject(pFeatureCursor)
+            If Marshal.IsComObject(pFeatureCursor) Then Marshal.FinalReleaseComObject(pFeatureCursor)
         Catch Err As Exception
             Throw New Exception("Unable to create or populate some default patch fields because: " & Err.Message, Err)
         Finally

@@ -95,7 +95,7 @@ Public Class FeatureHabitatClassifier
             _clipLayerName = saveClipPolygonAsShapefile()
 
             ' This releases the extracted shapefile before the geoprocessing tools read it.
-            Marshal.FinalReleaseComObject(landCoverFeatureClass)
+            If Marshal.IsComObject(landCoverFeatureClass) Then Marshal.FinalReleaseComObject(landCoverFeatureClass)
 
             Dim clippedLandCover As String = Nothing
             'clip is used because it does not require cleaning and refactoring and creates fewer edges
@@ -165,11 +165,11 @@ Public Class FeatureHabitatClassifier
                 pProg.Advance("Generating KML document for habitat layer...")
                 Dim habitatPatchesPopup As IHTMLPopupInfo = DirectCast(habFLayer, IHTMLPopupInfo)
                 habitatPatchesPopup.HTMLPopupEnabled = True
-                habitatPatchesPopup.HTMLPresentationStyle = esriHTMLPopupStyle.esriHPSTwoColumn
+                habitatPatchesPopup.HTMLPresentationStyle = esriHTMLPopupStyle.esriHTMLPopupStyleTwoColumnTable
                 MapUtil.saveLayerAsKml(habFLayer, _settings.kmlFile)
             End If
 
-            Marshal.FinalReleaseComObject(patchFeatureClass)
+            If Marshal.IsComObject(patchFeatureClass) Then Marshal.FinalReleaseComObject(patchFeatureClass)
 
             If Not _settings.addPatchToMap Then
                 ' This must still be the habitat layer added above. It is removed only after
@@ -193,7 +193,7 @@ Public Class FeatureHabitatClassifier
         Try
             ' The workspace is released before the folder is deleted. Open shapefiles would
             ' otherwise keep their files locked.
-            If _tempWorkspace IsNot Nothing Then Marshal.FinalReleaseComObject(_tempWorkspace)
+            If _tempWorkspace IsNot Nothing Then If Marshal.IsComObject(_tempWorkspace) Then Marshal.FinalReleaseComObject(_tempWorkspace)
             If _tempDir IsNot Nothing Then
                 AppUtil.removeTempDir(_tempDir)
                 ' Clearing the path makes a repeated cleanup skip the folder removal.
@@ -271,7 +271,7 @@ Public Class FeatureHabitatClassifier
             Dim pFLayer As ILayer = MapUtil.GetLayerByName(pScenario.layerName, _app, MapUtil.enumLayerType.Vector)
 
             MapUtil.CopyFeatures(DirectCast(pFLayer, IFeatureLayer), _tempDir & "\" & landUseName, pScenario.useSelected)
-            Marshal.FinalReleaseComObject(pFLayer)
+            If Marshal.IsComObject(pFLayer) Then Marshal.FinalReleaseComObject(pFLayer)
 
 
             pProg.Advance("Clipping land use layer...")
@@ -293,7 +293,7 @@ Public Class FeatureHabitatClassifier
             ' Every clipped land use feature gets the scenario value. This marks its area for the
             ' query after the union.
             MapUtil.calculateField(lFC.Update(Nothing, False), "HPP_LUSV", pScenario.classValue.ToString)
-            Marshal.FinalReleaseComObject(lFC)
+            If Marshal.IsComObject(lFC) Then Marshal.FinalReleaseComObject(lFC)
 
             pProg.Advance("Joining land use and land cover layers...")
             Dim newLandCover As String = AppUtil.getUniqueFileName(_tempDir, "LandCover_w_Scenario", ".shp")
@@ -312,7 +312,7 @@ Public Class FeatureHabitatClassifier
             ' This drops HPP_LUSV and the other attributes. Without it, the next scenario's union
             ' would bring a second HPP_LUSV field.
             MapUtil.TableUtil.removeFieldsExcept(pNewFC, _settings.landCoverValueField)
-            Marshal.FinalReleaseComObject(pNewFC)
+            If Marshal.IsComObject(pNewFC) Then Marshal.FinalReleaseComObject(pNewFC)
 
             Return newLandCover
         Catch ex As Exception
@@ -364,11 +364,11 @@ Public Class FeatureHabitatClassifier
                 End If
                 pFeat = pCursor.NextFeature()
             End While
-            Marshal.FinalReleaseComObject(pCursor)
+            If Marshal.IsComObject(pCursor) Then Marshal.FinalReleaseComObject(pCursor)
 
             ' The feature class and cursor are released before Dissolve, so the shapefile is not
             ' held open.
-            Marshal.FinalReleaseComObject(pFC)
+            If Marshal.IsComObject(pFC) Then Marshal.FinalReleaseComObject(pFC)
 
             'dissolve the reclassified features into single-part polygons
             Dim habitatPatchFile As String = "HabitatPatches.shp"

@@ -168,7 +168,7 @@ Public Class HabitatAnalysis
             MapUtil.CopyFeatures(pPatchLayer, _settings.outputPatchFile, _settings.useSelectedPatches)
             ' The layer object is fully released here, so pPatchLayer and pPatchDataset must not
             ' be used after this line.
-            System.Runtime.InteropServices.Marshal.FinalReleaseComObject(pPatchLayer)
+            If System.Runtime.InteropServices.Marshal.IsComObject(pPatchLayer) Then System.Runtime.InteropServices.Marshal.FinalReleaseComObject(pPatchLayer)
 
             progFrm.Advance("Preparing habitat analysis...")
             _pHabitatFeatureClass = MapUtil.ReturnFeatureClass(_settings.outputPatchFile)
@@ -766,10 +766,10 @@ Public Class HabitatAnalysis
             Dim ct As Integer = 0
             While (Not pFeature Is Nothing)
                 ct += 1
-                System.Runtime.InteropServices.Marshal.FinalReleaseComObject(pFeature)
+                If System.Runtime.InteropServices.Marshal.IsComObject(pFeature) Then System.Runtime.InteropServices.Marshal.FinalReleaseComObject(pFeature)
                 pFeature = pFeatureCursor.NextFeature
             End While
-            Marshal.FinalReleaseComObject(pFeatureCursor)
+            If Marshal.IsComObject(pFeatureCursor) Then Marshal.FinalReleaseComObject(pFeatureCursor)
             Return ct
         Else
             ' Without searchSelected, all features are counted, and errors propagate to the
@@ -861,13 +861,13 @@ Public Class HabitatAnalysis
                                 ' 0, and the scan of this window stops.
                                 If (nearestDistance < 0.0000000001) Then Exit While
                             End If
-                            Marshal.FinalReleaseComObject(pNeighborFeature)
+                            If Marshal.IsComObject(pNeighborFeature) Then Marshal.FinalReleaseComObject(pNeighborFeature)
                             pNeighborFeature = pFeatCursor.NextFeature()
                         End While
-                        Marshal.FinalReleaseComObject(pFeatCursor)
+                        If Marshal.IsComObject(pFeatCursor) Then Marshal.FinalReleaseComObject(pFeatCursor)
                     End If
-                    Marshal.FinalReleaseComObject(pEnvelope)
-                    Marshal.FinalReleaseComObject(pSpatialFilter)
+                    If Marshal.IsComObject(pEnvelope) Then Marshal.FinalReleaseComObject(pEnvelope)
+                    If Marshal.IsComObject(pSpatialFilter) Then Marshal.FinalReleaseComObject(pSpatialFilter)
                     ' As in the nearest neighbour search, a hit beyond the radius is not trusted.
                     ' The loop relies on the count check above having found at least one target
                     ' feature.
@@ -884,14 +884,14 @@ Public Class HabitatAnalysis
 
                 ' The per-patch COM objects are released here so their number stays bounded on
                 ' long runs.
-                Marshal.FinalReleaseComObject(pProximityOp)
-                Marshal.FinalReleaseComObject(pGeometry)
-                Marshal.FinalReleaseComObject(pFeature)
+                If Marshal.IsComObject(pProximityOp) Then Marshal.FinalReleaseComObject(pProximityOp)
+                If Marshal.IsComObject(pGeometry) Then Marshal.FinalReleaseComObject(pGeometry)
+                If Marshal.IsComObject(pFeature) Then Marshal.FinalReleaseComObject(pFeature)
 
                 pFeature = pFeatureCursor.NextFeature()
             End While
-            Marshal.FinalReleaseComObject(pFeatureCursor)
-            Marshal.FinalReleaseComObject(pFilterLayer)
+            If Marshal.IsComObject(pFeatureCursor) Then Marshal.FinalReleaseComObject(pFeatureCursor)
+            If Marshal.IsComObject(pFilterLayer) Then Marshal.FinalReleaseComObject(pFilterLayer)
         Catch ex As AccessViolationException
             Throw New Exception("Failed to calculate distance to nearest features. This may be caused by the large number of features involved in the analysis.", ex)
         Catch ex As Exception

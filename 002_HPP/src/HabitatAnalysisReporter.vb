@@ -26,7 +26,7 @@ Class HabitatAnalysisReporter
             ' landClassReports with it, so this must run before that ReDim.
             ReturnUniqueDescValues = pDataStats.UniqueValues
             m_intClasses = pDataStats.UniqueValueCount()
-            System.Runtime.InteropServices.Marshal.FinalReleaseComObject(pFeatCursor)
+            If System.Runtime.InteropServices.Marshal.IsComObject(pFeatCursor) Then System.Runtime.InteropServices.Marshal.FinalReleaseComObject(pFeatCursor)
         End With
     End Function
     ''' <summary>
@@ -313,7 +313,7 @@ Class HabitatAnalysisReporter
             ReturnLandCoverArea = ReturnLandCoverArea + CDbl(pFeature.Value(intAreaIndex))
             pFeature = pFeatCursor.NextFeature
         Loop
-        System.Runtime.InteropServices.Marshal.FinalReleaseComObject(pFeatCursor)
+        If System.Runtime.InteropServices.Marshal.IsComObject(pFeatCursor) Then System.Runtime.InteropServices.Marshal.FinalReleaseComObject(pFeatCursor)
     End Function
     Private Function ReturnLandCoverFeatCount(ByVal strLandCoverClass As String) As Integer
         Dim pQueryFilt As IQueryFilter

@@ -8,7 +8,7 @@ Imports System.Xml.Serialization
 Imports ESRI.ArcGIS.Geodatabase
 Imports ESRI.ArcGIS.Geometry
 Imports System.Text
-Imports SorterUtil
+Imports HPP.SorterUtil
 
 Public Class HabitatAnalysisWizard
 
@@ -197,6 +197,25 @@ Public Class HabitatAnalysisWizard
 
         End Set
     End Property
+
+    Public Sub New(ByVal app As IApplication)
+        InitializeComponent()
+        _pApp = app
+        _pMap = CType(app.Document, ESRI.ArcGIS.ArcMapUI.IMxDocument).FocusMap
+        ' One help topic per tab, in tab order: Welcome, General, Landscape, Custom, Output.
+        _pageHelps = New String() {"index.html#analysis", "index.html#analysis", "index.html#analysis", "index.html#analysis", "index.html#analysis"}
+        _listViewColumnSorter = New ListViewColumnSorter()
+        Me.lstSettingsFiles.ListViewItemSorter = _listViewColumnSorter
+        AddHandler Me.FormClosed, AddressOf frmProject_FormClosed
+        AddHandler Me.FormClosing, AddressOf ProjectForm_FormClosing
+        m_ActiveViewEventsSelectionChanged = New IActiveViewEvents_SelectionChangedEventHandler(AddressOf OnActiveViewEventsSelectionChanged)
+        m_ActiveViewEventsContentsChanged = New IActiveViewEvents_ContentsChangedEventHandler(AddressOf OnMapContentsChanged)
+        AddHandler CType(_pMap, IActiveViewEvents_Event).SelectionChanged, m_ActiveViewEventsSelectionChanged
+        AddHandler CType(_pMap, IActiveViewEvents_Event).ContentsChanged, m_ActiveViewEventsContentsChanged
+        populatePatchLayers()
+        listAnalysisProjects()
+        tabctrlHabitatAnalysis_SelectedIndexChanged(Nothing, Nothing)
+    End Sub
 
     ''' <summary>
     ''' Only polygon layers with the default habitat fields are listed. The previous choice is

@@ -742,14 +742,14 @@ Public Class MapUtil
         If Not pFeatureClass Is Nothing Then
             Dim pDataset As IDataset = pFeatureClass
             MapUtil.removeFeatureClass(pDataset)
-            System.Runtime.InteropServices.Marshal.FinalReleaseComObject(pFeatureClass)
+            If System.Runtime.InteropServices.Marshal.IsComObject(pFeatureClass) Then System.Runtime.InteropServices.Marshal.FinalReleaseComObject(pFeatureClass)
         End If
     End Sub
     Public Shared Sub removeFeatureClass(ByRef pDataset As IDataset)
         If Not pDataset Is Nothing Then
             ' Datasets that cannot be deleted stay on disk but are still released.
             If pDataset.CanDelete Then pDataset.Delete()
-            System.Runtime.InteropServices.Marshal.FinalReleaseComObject(pDataset)
+            If System.Runtime.InteropServices.Marshal.IsComObject(pDataset) Then System.Runtime.InteropServices.Marshal.FinalReleaseComObject(pDataset)
         End If
     End Sub
     Public Shared Sub CopyFeatures(ByVal sourceFeatureClass As String, ByVal outputFeatureClass As String)
@@ -845,7 +845,7 @@ Public Class MapUtil
                     "Messages: " & vbNewLine & gp.GetMessages(pIndex), ex)
         Finally
             ' Runs on success and on failure, so each call releases its own geoprocessor.
-            If gp IsNot Nothing Then System.Runtime.InteropServices.Marshal.FinalReleaseComObject(gp)
+            If gp IsNot Nothing Then If System.Runtime.InteropServices.Marshal.IsComObject(gp) Then System.Runtime.InteropServices.Marshal.FinalReleaseComObject(gp)
         End Try
     End Sub
 
@@ -876,7 +876,7 @@ Public Class MapUtil
         ' Applies the expression to every row of pCursor; the calculator's COM wrapper is released
         ' straight after.
         pFieldCal.Calculate()
-        System.Runtime.InteropServices.Marshal.FinalReleaseComObject(pFieldCal)
+        If System.Runtime.InteropServices.Marshal.IsComObject(pFieldCal) Then System.Runtime.InteropServices.Marshal.FinalReleaseComObject(pFieldCal)
     End Sub
 #End Region
 
@@ -929,7 +929,7 @@ Public Class MapUtil
                 End If
             Next
         End Sub
-        Public Shared Sub removeFieldsExcept(ByVal pTable As ITable, ByVal fieldNames As String())
+        Public Shared Sub removeFieldsExcept(ByVal pTable As ITable, ByVal ParamArray fieldNames As String())
             ' The kept names are joined into one anchored, case-insensitive pattern, so each must
             ' match a field name whole: "ID" keeps "id" but not "ID2". With an empty array the
             ' pattern only matches an empty name, so every field except the object ID and geometry

@@ -187,7 +187,7 @@ Public Class PatchClasses
         End If
     End Sub
 
-    Public Function checkUserInputs() As Boolean
+    Public Function checkUserInputs() As Boolean Implements WizardPage.checkUserInputs
         errorProvider.Clear()
         If cbxValueField.SelectedIndex <= 0 Then
             errorProvider.SetError(Me.cbxValueField, "Please select the land cover value field.")
@@ -493,8 +493,8 @@ Public Class PatchClasses
         Finally
             ' In Finally, so the COM references are released even when creating or filling the
             ' field fails.
-            Runtime.InteropServices.Marshal.FinalReleaseComObject(table)
-            Runtime.InteropServices.Marshal.FinalReleaseComObject(layer)
+            If Runtime.InteropServices.Marshal.IsComObject(table) Then Runtime.InteropServices.Marshal.FinalReleaseComObject(table)
+            If Runtime.InteropServices.Marshal.IsComObject(layer) Then Runtime.InteropServices.Marshal.FinalReleaseComObject(layer)
             addProgressBar.KillDialog()
             System.Windows.Forms.Cursor.Current = Cursors.Default
         End Try

@@ -395,6 +395,35 @@ Public Class PatchDataset
         Return bGood
     End Function
 
+    Public Sub tryForward() Implements WizardPage.tryForward
+        If _initialized Then Return
+        OnActiveViewContentsChanged()
+        AddHandler CType(_wizard.map, IActiveViewEvents_Event).ItemAdded, AddressOf OnActiveViewItemAdded
+        AddHandler CType(_wizard.map, IActiveViewEvents_Event).ItemDeleted, AddressOf OnActiveViewItemDeleted
+        Dim settings As HabitatClassificationSettings = _wizard.settings
+        If Not settings Is Nothing Then
+            cbxLandCoverDataset.SelectedIndex = cbxLandCoverDataset.FindStringExact(settings.landCoverDataset)
+            If Not settings.extentMapLayerName Is Nothing Then cbxMapLayer.SelectedIndex = cbxMapLayer.FindStringExact(settings.extentMapLayerName)
+            Select Case settings.analysisExtent
+                Case HabitatClassificationSettings.AnalysisExtentType.extentMapView : optMapViewExtent.Checked = True
+                Case HabitatClassificationSettings.AnalysisExtentType.extentLandCoverLayer : optLandCoverExtent.Checked = True
+                Case HabitatClassificationSettings.AnalysisExtentType.extentMapLayer : optMapLayerExtent.Checked = True
+            End Select
+            chkUseSelected.Checked = chkUseSelected.Enabled AndAlso settings.extentMapLayerUseSelected
+            chkLimitPatchSize.Checked = settings.limitPatchSize
+            If settings.limitPatchSize Then
+                txtMinPatchSize.Text = CStr(settings.minimalPatchSize)
+                If Not settings.patchSizeUnits Is Nothing Then cbxPatchSizeUnit.SelectedIndex = cbxPatchSizeUnit.FindStringExact(settings.patchSizeUnits)
+            End If
+        End If
+        _initialized = True
+    End Sub
+
+    Public Sub removeMapHandlers()
+        RemoveHandler CType(_wizard.map, IActiveViewEvents_Event).ItemAdded, AddressOf OnActiveViewItemAdded
+        RemoveHandler CType(_wizard.map, IActiveViewEvents_Event).ItemDeleted, AddressOf OnActiveViewItemDeleted
+    End Sub
+
     Private Sub OnActiveViewItemAdded(ByVal item As Object)
         OnActiveViewContentsChanged()
     End Sub

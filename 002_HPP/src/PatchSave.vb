@@ -51,6 +51,19 @@ Public Class PatchSave
             Return Nothing
         End Get
     End Property
+    Public ReadOnly Property generateReport() As Boolean
+        Get
+            Return chkGenerateReport.Checked
+        End Get
+    End Property
+    Public ReadOnly Property reportFile() As String
+        Get
+            If chkGenerateReport.Checked AndAlso txtReportFile.Text.Trim.Length > 0 Then
+                Return txtReportFile.Text.Trim
+            End If
+            Return Nothing
+        End Get
+    End Property
     Public ReadOnly Property addPatchToMap() As Boolean
         Get
             Return chkAddToMap.Checked
@@ -89,6 +102,9 @@ Public Class PatchSave
         ElseIf chkGenerateKml.Checked AndAlso txtKmlFile.Text.Trim.Length = 0 Then
             'do a check for null input for KML File
             ErrorProvider.SetError(txtKmlFile, "Please specify the path/name for the generated KML file.")
+            Return False
+        ElseIf chkGenerateReport.Checked AndAlso txtReportFile.Text.Trim.Length = 0 Then
+            ErrorProvider.SetError(txtReportFile, "Please specify the path/name for the generated report file.")
             Return False
         End If
         Return True

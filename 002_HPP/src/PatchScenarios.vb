@@ -11,6 +11,16 @@ Public Class PatchScenarios
     Private _wizard As HabitatClassificationWizard
 #End Region
 
+    Public Sub New(ByVal wizard As HabitatClassificationWizard)
+        InitializeComponent()
+        _wizard = wizard
+        AddHandler CType(_wizard.map, IActiveViewEvents_Event).SelectionChanged, AddressOf OnActiveViewEventsSelectionChanged
+    End Sub
+
+    Public Sub removeMapHandlers()
+        RemoveHandler CType(_wizard.map, IActiveViewEvents_Event).SelectionChanged, AddressOf OnActiveViewEventsSelectionChanged
+    End Sub
+
 #Region "Public properties"
     Public ReadOnly Property applyLandUseScenarios() As Boolean
         Get

@@ -180,10 +180,10 @@ Public Class RasterHabitatClassifier
         Finally
             ' pLCRaster and pRegGrp are written to the temp workspace, so they are released before
             ' removeTempDir deletes it.
-            If Not pPatchFC Is Nothing Then Marshal.FinalReleaseComObject(pPatchFC)
-            If Not pRegGrp Is Nothing Then Marshal.FinalReleaseComObject(pRegGrp)
-            If Not pLCRaster Is Nothing Then Marshal.FinalReleaseComObject(pLCRaster)
-            If Not newLCRaster Is Nothing Then Marshal.FinalReleaseComObject(newLCRaster)
+            If Not pPatchFC Is Nothing Then If Marshal.IsComObject(pPatchFC) Then Marshal.FinalReleaseComObject(pPatchFC)
+            If Not pRegGrp Is Nothing Then If Marshal.IsComObject(pRegGrp) Then Marshal.FinalReleaseComObject(pRegGrp)
+            If Not pLCRaster Is Nothing Then If Marshal.IsComObject(pLCRaster) Then Marshal.FinalReleaseComObject(pLCRaster)
+            If Not newLCRaster Is Nothing Then If Marshal.IsComObject(newLCRaster) Then Marshal.FinalReleaseComObject(newLCRaster)
             AppUtil.removeTempDir(strTempDir)
             ' Runs in Finally so the progress dialog closes on failure as well.
             _progressor.KillDialog()
@@ -286,7 +286,7 @@ Public Class RasterHabitatClassifier
                 numberRemap.MapValue(CInt(pRow.Value(ifield)), CInt(iLCVField))
                 pRow = pCursor.NextRow()
             End While
-            Marshal.FinalReleaseComObject(pCursor)
+            If Marshal.IsComObject(pCursor) Then Marshal.FinalReleaseComObject(pCursor)
             Dim pChangedLC As IRaster = pRasterReclassOp.ReclassByRemap(pLCRaster, numberRemap, False)
             Return pChangedLC
         Catch ex As Exception
@@ -318,8 +318,8 @@ Public Class RasterHabitatClassifier
                 .Expression = "[" & "Shape_Area" & "]"
             End With
             pCalculator.Calculate()
-            Marshal.FinalReleaseComObject(pCalculator)
-            Marshal.FinalReleaseComObject(pCursor)
+            If Marshal.IsComObject(pCalculator) Then Marshal.FinalReleaseComObject(pCalculator)
+            If Marshal.IsComObject(pCursor) Then Marshal.FinalReleaseComObject(pCursor)
             Try
                 GC.Collect()
                 ' Classification types are compared as exact strings. "Simple" puts every patch in
@@ -334,8 +334,8 @@ Public Class RasterHabitatClassifier
                         .Expression = """" & "Habitat" & """"
                     End With
                     pCalculator.Calculate()
-                    Marshal.FinalReleaseComObject(pCalculator)
-                    Marshal.FinalReleaseComObject(pCursor)
+                    If Marshal.IsComObject(pCalculator) Then Marshal.FinalReleaseComObject(pCalculator)
+                    If Marshal.IsComObject(pCursor) Then Marshal.FinalReleaseComObject(pCursor)
 
                     pCursor = pPatchFeatureClass.Update(Nothing, True)
                     Dim pCalculator1 As ICalculator = New Calculator
@@ -345,8 +345,8 @@ Public Class RasterHabitatClassifier
                         .Expression = "1"
                     End With
                     pCalculator1.Calculate()
-                    Marshal.FinalReleaseComObject(pCalculator1)
-                    Marshal.FinalReleaseComObject(pCursor)
+                    If Marshal.IsComObject(pCalculator1) Then Marshal.FinalReleaseComObject(pCalculator1)
+                    If Marshal.IsComObject(pCursor) Then Marshal.FinalReleaseComObject(pCursor)
                 End If
                 If _settings.classificationType = "Unique" OrElse _settings.classificationType = "Grouped" Then
                     Dim iInc As Integer
@@ -372,8 +372,8 @@ Public Class RasterHabitatClassifier
                                     .Field = "Cls_Name"
                                 End With
                                 pCalculator.Calculate()
-                                Marshal.FinalReleaseComObject(pCalculator)
-                                Marshal.FinalReleaseComObject(pCursor)
+                                If Marshal.IsComObject(pCalculator) Then Marshal.FinalReleaseComObject(pCalculator)
+                                If Marshal.IsComObject(pCursor) Then Marshal.FinalReleaseComObject(pCursor)
 
                                 'for each selected link record, set class value
                                 pCursor = pPatchFeatureClass.Update(pFilter, True)
@@ -384,8 +384,8 @@ Public Class RasterHabitatClassifier
                                     .Field = "Cls_Value"
                                 End With
                                 pCalculatorValue.Calculate()
-                                Marshal.FinalReleaseComObject(pCalculatorValue)
-                                Marshal.FinalReleaseComObject(pCursor)
+                                If Marshal.IsComObject(pCalculatorValue) Then Marshal.FinalReleaseComObject(pCalculatorValue)
+                                If Marshal.IsComObject(pCursor) Then Marshal.FinalReleaseComObject(pCursor)
                             End If
                         End If
                     Next
@@ -406,8 +406,8 @@ Public Class RasterHabitatClassifier
                 .Expression = "[Area_Size] / " & dConvFactorToAcres
             End With
             pArea_Acres_Calc.Calculate()
-            Marshal.FinalReleaseComObject(pArea_Acres_Calc)
-            Marshal.FinalReleaseComObject(pCursor)
+            If Marshal.IsComObject(pArea_Acres_Calc) Then Marshal.FinalReleaseComObject(pArea_Acres_Calc)
+            If Marshal.IsComObject(pCursor) Then Marshal.FinalReleaseComObject(pCursor)
 
             GC.Collect()
             pCursor = pPatchFeatureClass.Update(Nothing, True)
@@ -418,8 +418,8 @@ Public Class RasterHabitatClassifier
                 .Expression = "[Area_Size] / " & dConvFactorToHectares
             End With
             pArea_Hect_Calc.Calculate()
-            Marshal.FinalReleaseComObject(pArea_Hect_Calc)
-            Marshal.FinalReleaseComObject(pCursor)
+            If Marshal.IsComObject(pArea_Hect_Calc) Then Marshal.FinalReleaseComObject(pArea_Hect_Calc)
+            If Marshal.IsComObject(pCursor) Then Marshal.FinalReleaseComObject(pCursor)
 
             GC.Collect()
             pCursor = pPatchFeatureClass.Update(Nothing, True)
@@ -435,8 +435,8 @@ Public Class RasterHabitatClassifier
                 End If
             End With
             pPatchIdCalculator.Calculate()
-            Marshal.FinalReleaseComObject(pPatchIdCalculator)
-            Marshal.FinalReleaseComObject(pCursor)
+            If Marshal.IsComObject(pPatchIdCalculator) Then Marshal.FinalReleaseComObject(pPatchIdCalculator)
+            If Marshal.IsComObject(pCursor) Then Marshal.FinalReleaseComObject(pCursor)
 
             With pPatchFeatureClass
                 If _isFileGeoDatabase Then
@@ -500,8 +500,8 @@ Public Class RasterHabitatClassifier
                 End With
                 pValueFC = pValueConversionOp.RasterDataToPolygonFeatureData(pValueRasterDescriptor, _
                                                               pWksp, FileName + "_value", False)
-                Marshal.FinalReleaseComObject(pValueRasterDescriptor)
-                Marshal.FinalReleaseComObject(pValueConversionOp)
+                If Marshal.IsComObject(pValueRasterDescriptor) Then Marshal.FinalReleaseComObject(pValueRasterDescriptor)
+                If Marshal.IsComObject(pValueConversionOp) Then Marshal.FinalReleaseComObject(pValueConversionOp)
             Catch ex As Exception
                 Throw New Exception("An error occurred while converting the 'value' raster to polygons because: " & ex.Message, ex)
             End Try
@@ -521,8 +521,8 @@ Public Class RasterHabitatClassifier
                 End With
                 pLinkFC = pLinkConversionOp.RasterDataToPolygonFeatureData(pLinkRasterDescriptor, _
                                                                         pWksp, FileName + "_link", False)
-                Marshal.FinalReleaseComObject(pLinkRasterDescriptor)
-                Marshal.FinalReleaseComObject(pLinkConversionOp)
+                If Marshal.IsComObject(pLinkRasterDescriptor) Then Marshal.FinalReleaseComObject(pLinkRasterDescriptor)
+                If Marshal.IsComObject(pLinkConversionOp) Then Marshal.FinalReleaseComObject(pLinkConversionOp)
             Catch ex As Exception
                 Throw New Exception("An error occurred while converting the 'link' raster to polygons because: " & ex.Message, ex)
             End Try
@@ -579,8 +579,8 @@ Public Class RasterHabitatClassifier
                 If Not pUnionFC Is Nothing Then
                     MapUtil.removeFeatureClass(pUnionFC)
                 End If
-                If Not pWksp Is Nothing Then Marshal.FinalReleaseComObject(pWksp)
-                If Not pLCProps Is Nothing Then Marshal.FinalReleaseComObject(pLCProps)
+                If Not pWksp Is Nothing Then If Marshal.IsComObject(pWksp) Then Marshal.FinalReleaseComObject(pWksp)
+                If Not pLCProps Is Nothing Then If Marshal.IsComObject(pLCProps) Then Marshal.FinalReleaseComObject(pLCProps)
             Catch ex As Exception
 
             End Try

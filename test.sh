@@ -1,0 +1,10 @@
+#!/usr/bin/env bash
+# Builds everything and runs the tests under Mono and Xvfb; ends with "N passed, N failed".
+set -uo pipefail
+cd "$(dirname "$0")"
+dotnet build HPP.sln -v q -nologo || exit 1
+runner=$(ls "$(dotnet nuget locals global-packages --list | sed 's/^[^:]*: //')"/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe)
+MONO_IOMAP=all xvfb-run -a mono "$runner" tests/HPP.Tests/bin/Debug/HPP.Tests.dll -noshadow -parallel none "$@" | tee /tmp/hpp-tests.log
+status=${PIPESTATUS[0]}
+awk -F'[:,] *' '/Total: [0-9]/{t+=$2; f+=$4+$6} END{printf "%d passed, %d failed\n", t-f, f}' /tmp/hpp-tests.log
+exit $status

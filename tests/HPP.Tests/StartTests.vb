@@ -1,0 +1,63 @@
+Imports Xunit
+
+''' <summary>The start program, the HPP menu, help and the error report.</summary>
+Public Class StartTests
+    Private Shared Function Item(ByVal window As ArcMap.MainWindow, ByVal caption As String) As ToolStripMenuItem
+        Dim all As Func(Of ToolStripItemCollection, IEnumerable(Of ToolStripMenuItem)) = Nothing
+        all = Function(items) items.OfType(Of ToolStripMenuItem)().SelectMany(Function(i) {i}.Concat(all(i.DropDownItems)))
+        Return all(window.MenuBar.Items).FirstOrDefault(Function(i) i.Text = caption)
+    End Function
+
+    <Fact>
+    Public Sub StartShowsTheLayersAndTheHppMenu()
+        Dim folder As String = TestData.NewFolder()
+        Dim a As String = TestData.Squares(folder, "a", {"CODE"}, New Object() {0, 0, 10, 1})
+        Dim b As String = TestData.Squares(folder, "b", {"CODE"}, New Object() {0, 0, 10, 2})
+        Using window As New ArcMap.MainWindow(TestData.App(a, b))
+            Assert.Equal(New String() {"a", "b"}, window.LayerList.Items.Cast(Of String).ToArray())
+            For Each caption As String In {"Classify Habitats...", "Habitat Analysis...", "Data Explorer...", "Habitat Priority Planner Help"}
+                Assert.True(Item(window, caption).Enabled, caption)
+            Next
+            Assert.Equal("9.3", HPP.MapUtil.getArcGISVersion())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ClassifyHabitatsWithAnEmptyMapSaysSo()
+        Using window As New ArcMap.MainWindow(TestData.App()), dialogs As New Dialogs()
+            Item(window, "Classify Habitats...").PerformClick()
+            Assert.Contains("No layers found in the current map", dialogs.All)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub HelpOpensTheShippedHelpPage()
+        Using window As New ArcMap.MainWindow(TestData.App())
+            Item(window, "Habitat Priority Planner Help").PerformClick()
+            Dim browser As MiniWebBrowser = Application.OpenForms.OfType(Of MiniWebBrowser)().Single()
+            Assert.True(browser.Visible)
+            ' Mono has no web browser engine, so the page itself is not drawn (see README).
+            Assert.True(System.IO.File.Exists(System.IO.Path.Combine(AppUtil.getAppPath(), "help", "index.html")))
+            browser.Hide()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ReportExceptionShowsSummaryAndDetails()
+        Dim summary As String = Nothing, details As String = Nothing, title As String = Nothing
+        Using dialogs As New Dialogs()
+            dialogs.OnShown = Sub(window)
+                                  Dim box As TextBox = Dialogs.AllControls(window).OfType(Of TextBox)().First()
+                                  title = window.Text
+                                  summary = box.Text
+                                  Dialogs.AllControls(window).OfType(Of Button)().First(Function(b) b.Text = "Details").PerformClick()
+                                  details = box.Text
+                              End Sub
+            AppUtil.reportException(New InvalidOperationException("layer is gone"), Nothing, "HPP Analysis Error", Nothing, "<settings>state</settings>")
+        End Using
+        Assert.Equal("HPP Analysis Error", title)
+        Assert.Equal("layer is gone", summary)
+        Assert.Contains("System.InvalidOperationException: layer is gone", details)
+        Assert.Contains("<settings>state</settings>", details)
+    End Sub
+End Class
