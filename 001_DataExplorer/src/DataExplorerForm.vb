@@ -100,7 +100,8 @@ Public Class DataExplorerForm
 
         ' esriGeometryAny lists feature layers of every geometry type.
         MapUtil.AddFeatureLayerToComboBox(Me.cboLayerName, m_pMap, ESRI.ArcGIS.Geometry.esriGeometryType.esriGeometryAny)
-        MapUtil.AddFieldsFromLayerToComboBox(Me.cboLayerName.Text, m_pApplication, Me.cboFieldNames, False)
+        ' Selecting the first layer fills its fields through cboLayerName_SelectedIndexChanged.
+        If Me.cboLayerName.Items.Count > 0 Then Me.cboLayerName.SelectedIndex = 0
 
         lblSelect.Text = "Select * FROM " & cboLayerName.Text & " Where"
     End Sub
@@ -252,6 +253,7 @@ Public Class DataExplorerForm
         ' The old histogram stays hidden until ChangeFields draws a field from the new layer.
         Me.chrtHistogram.ChartAreas("Default").Visible = False
 
+        Me.cboFieldNames.Items.Clear()
         MapUtil.AddFieldsFromLayerToComboBox(Me.cboLayerName.Text, m_pApplication, Me.cboFieldNames, False)
 
         lblSelect.Text = "Select * FROM " & cboLayerName.Text & " Where"
