@@ -3,8 +3,9 @@
 set -uo pipefail
 cd "$(dirname "$0")"
 dotnet build HPP.sln -v q -nologo || exit 1
+log=$(mktemp)
 runner=$(ls "$(dotnet nuget locals global-packages --list | sed 's/^[^:]*: //')"/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe)
-MONO_IOMAP=all xvfb-run -a mono "$runner" tests/HPP.Tests/bin/Debug/HPP.Tests.dll -noshadow -parallel none "$@" | tee /tmp/hpp-tests.log
+MONO_IOMAP=all xvfb-run -a mono "$runner" tests/HPP.Tests/bin/Debug/HPP.Tests.dll -noshadow -parallel none "$@" | tee "$log"
 status=${PIPESTATUS[0]}
-awk -F'[:,] *' '/Total: [0-9]/{t+=$2; f+=$4+$6} END{printf "%d passed, %d failed\n", t-f, f}' /tmp/hpp-tests.log
+awk -F'[:,] *' '/Total: [0-9]/{t+=$2; f+=$4+$6} END{printf "%d passed, %d failed\n", t-f, f}' "$log"
 exit $status
