@@ -9,7 +9,7 @@ Public Module Program
     <STAThread()>
     Public Sub Main(ByVal args As String())
         Application.EnableVisualStyles()
-        Dim app As HostApplication = HostApplication.Create(args)
+        Dim app As HostApplication = HostApplication.Create(Array.ConvertAll(args, AddressOf System.IO.Path.GetFullPath))
         Application.Run(New MainWindow(app))
     End Sub
 
