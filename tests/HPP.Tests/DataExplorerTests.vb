@@ -89,6 +89,24 @@ Public Class DataExplorerTests
     End Sub
 
     <Fact>
+    Public Sub FieldHoldingANullShowsItsMessage()
+        Dim gdb As String = System.IO.Path.Combine(_folder, "nulls.gdb")
+        System.IO.Directory.CreateDirectory(gdb)
+        Dim field As Func(Of String, String, String) = Function(name, type) "<Field Name=""" & name & """ AliasName=""" & name & """ Type=""" & type & """ Length=""8"" Precision=""0"" Scale=""0"" IsNullable=""true"" Editable=""true"" />"
+        System.IO.File.WriteAllText(System.IO.Path.Combine(gdb, "parcels.features.xml"),
+            "<FeatureClass Name=""parcels"" AliasName=""parcels"" ShapeType=""esriGeometryPolygon"" NextOID=""3""><SpatialReference /><Fields>" &
+            field("OBJECTID", "esriFieldTypeOID") & field("Shape", "esriFieldTypeGeometry") & field("VALUE", "esriFieldTypeDouble") & "</Fields><Rows>" &
+            "<Row><V>1</V><V>POLYGON ((0 0, 0 1, 1 1, 1 0, 0 0))</V><V>5</V></Row><Row><V>2</V><V>POLYGON ((2 0, 2 1, 3 1, 3 0, 2 0))</V><V null=""true"" /></Row></Rows></FeatureClass>")
+        _app.Map.AddLayer(ESRI.ArcGIS.Carto.LayerFactory.OpenLayer(System.IO.Path.Combine(gdb, "parcels")))
+        Dim form As Form = Open()
+        Using dialogs As New Dialogs()
+            Choose(form, "cboFieldNames", "VALUE")
+            Assert.Contains("The selected field contains null values", dialogs.All)
+        End Using
+        Close(form)
+    End Sub
+
+    <Fact>
     Public Sub RangeSelectsTheFeaturesInIt()
         Dim form As Form = Open()
         Choose(form, "cboFieldNames", "AREA")
