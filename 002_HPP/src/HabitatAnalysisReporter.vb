@@ -133,7 +133,7 @@ Class HabitatAnalysisReporter
                         .fieldName = CType(strField, String)
                         .fieldCount = statRes.Count
                         .fieldMean = Format(statRes.Mean, "Standard")
-                        .fieldMedian = statRes.StandardDeviation
+                        .fieldMedian = Format(CalculateMedian(CType(strField, String), CType(strLandClass, String)), "Standard")
                         .fieldStdDev = Format(statRes.StandardDeviation, "Standard")
                         .fieldMin = Format(statRes.Minimum, "Standard")
                         .fieldMax = Format(statRes.Maximum, "Standard")
@@ -346,6 +346,20 @@ Class HabitatAnalysisReporter
             .Field = strFieldName
         End With
         CalculateStatistics = pDataset.Statistics
+    End Function
+    Private Function CalculateMedian(ByVal strFieldName As String, ByVal strLandCoverClass As String) As Decimal
+        Dim values As New List(Of Decimal)
+        Dim intField As Integer = m_pHabFeatClass.FindField(strFieldName)
+        Dim intClass As Integer = m_pHabFeatClass.FindField("Cls_Name")
+        Dim pFeatCursor As IFeatureCursor = m_pHabFeatClass.Search(Nothing, False)
+        Dim pFeature As IFeature = pFeatCursor.NextFeature
+        Do Until pFeature Is Nothing
+            If CStr(pFeature.Value(intClass)) = strLandCoverClass AndAlso Not IsDBNull(pFeature.Value(intField)) Then values.Add(CDec(pFeature.Value(intField)))
+            pFeature = pFeatCursor.NextFeature
+        Loop
+        If System.Runtime.InteropServices.Marshal.IsComObject(pFeatCursor) Then System.Runtime.InteropServices.Marshal.FinalReleaseComObject(pFeatCursor)
+        If values.Count = 0 Then Return 0
+        Return MathAverage.Average(values.ToArray, MathAverage.enumAverageType.Median)
     End Function
 
 

@@ -117,8 +117,7 @@ Public Class PatchClassification
 
     _simpleClassification.lstLandClasses.Items.Clear()
     For ii As Integer = 0 To landCoverClasses.Length - 1
-      ' The third argument is the checked state; 0 converts to False.
-      _simpleClassification.lstLandClasses.Items.Add(landCoverClasses(ii).classValue & ": " & landCoverClasses(ii).className, If(landCoverDict.ContainsKey(landCoverClasses(ii).classValue), landCoverDict.Item(landCoverClasses(ii).classValue), 0))
+      _simpleClassification.lstLandClasses.Items.Add(landCoverClasses(ii).classValue & ": " & landCoverClasses(ii).className, If(landCoverDict.ContainsKey(landCoverClasses(ii).classValue), landCoverDict.Item(landCoverClasses(ii).classValue), False))
     Next
 
     _landCoverDataset = _wizard.datasetPage.landCoverDataset
@@ -155,7 +154,7 @@ Public Class PatchClassification
 
     _uniqueClassification.lstLandClasses.Items.Clear()
     For ii As Integer = 0 To landCoverClasses.Length - 1
-      _uniqueClassification.lstLandClasses.Items.Add(landCoverClasses(ii).classValue & ": " & landCoverClasses(ii).className, If(landCoverDict.ContainsKey(landCoverClasses(ii).classValue), landCoverDict.Item(landCoverClasses(ii).classValue), 0))
+      _uniqueClassification.lstLandClasses.Items.Add(landCoverClasses(ii).classValue & ": " & landCoverClasses(ii).className, If(landCoverDict.ContainsKey(landCoverClasses(ii).classValue), landCoverDict.Item(landCoverClasses(ii).classValue), False))
     Next
 
     _landCoverDataset = _wizard.datasetPage.landCoverDataset

@@ -256,8 +256,8 @@ Public Class RasterHabitatClassifier
                 Dim strDissPoly As String = "SelectedFeat"
                 ' The geoprocessing tool is given the layer name, and the dissolved result is read
                 ' back from the temp workspace.
-                MapUtil.execGeoProcess("Dissolve_management", changeScenario.layerName, _rasterEnvi.OutWorkspace.PathName, strDissPoly, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing)
-                pTarget = MapUtil.ReturnFeatureClass(_rasterEnvi.OutWorkspace.PathName & strDissPoly)
+                MapUtil.execGeoProcess("Dissolve_management", changeScenario.layerName, _rasterEnvi.OutWorkspace.PathName & "\" & strDissPoly, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing)
+                pTarget = MapUtil.ReturnFeatureClass(_rasterEnvi.OutWorkspace.PathName & "\" & strDissPoly)
             Else
                 pTarget = pLayerF.FeatureClass
             End If
@@ -627,14 +627,15 @@ Public Class RasterHabitatClassifier
             Dim pNumRemap As INumberRemap = New NumberRemap
             Dim iReclassed As IRaster
             Dim i As Integer
-            ' Only classes flagged for reclassification are put into the remap.
+            ' Only classes flagged for reclassification are put into the remap; the other classes
+            ' are not habitat and become no data.
             For i = 0 To _settings.landCoverClasses.Length - 1
                 If _settings.landCoverClasses(i).reclassification Then
                     pNumRemap.MapValue(_settings.landCoverClasses(i).classValue, _settings.landCoverClasses(i).newValue)
                 End If
             Next
             Dim pRemap As IRemap = pNumRemap
-            iReclassed = pReclassOp.ReclassByRemap(pGeoDs, pRemap, False)
+            iReclassed = pReclassOp.ReclassByRemap(pGeoDs, pRemap, True)
             Return iReclassed
         Catch ex As Exception
             Throw New Exception("An error occurred while reclassifying raster layer because: " & ex.Message, ex)

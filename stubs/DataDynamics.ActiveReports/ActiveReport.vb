@@ -250,7 +250,7 @@ Namespace DataDynamics.ActiveReports
 
             Private Sub NewPage()
                 EndPage()
-                _page = New Page With {.Width = _report.PageSettings.PaperWidth, .Height = _report.PageSettings.PaperHeight}
+                _page = New Page(_report.PageSettings.PaperWidth, _report.PageSettings.PaperHeight)
                 Document.Pages.Add(_page)
                 _y = _top
                 PlaceFixed(_report.Sections.FirstOrDefault(Function(s) TypeOf s Is PageHeader), _top)

@@ -16,9 +16,65 @@ Namespace DataDynamics.ActiveReports.Document
 
     ''' <summary>One page: its size and the text, lines and pictures on it (inches from the top left corner).</summary>
     Public Class Page
-        Friend Width As Single = 8.5
-        Friend Height As Single = 11
         Friend ReadOnly Items As New List(Of PageItem)
+
+        Friend Sub New(width As Single, height As Single)
+            Me.Width = width
+            Me.Height = height
+        End Sub
+
+        ''' <summary>Paper width in inches.</summary>
+        Public ReadOnly Property Width As Single
+        ''' <summary>Paper height in inches.</summary>
+        Public ReadOnly Property Height As Single
+
+        ''' <summary>Draws the page's items at dpi pixels per inch, placed as the PDF export places them.</summary>
+        Public Sub Draw(g As Graphics, dpi As Single)
+            For Each it As PageItem In Items
+                Dim x As Single = it.X * dpi, y As Single = it.Y * dpi, w As Single = it.W * dpi, h As Single = it.H * dpi
+                Select Case it.Kind
+                    Case ItemKind.Text
+                        DrawText(g, it, x, y, w, dpi)
+                    Case ItemKind.Line, ItemKind.Box
+                        Using pen As New Pen(it.Color, Math.Max(1.0F, it.LineWeight / 72 * dpi))
+                            If it.Kind = ItemKind.Line Then g.DrawLine(pen, x, y, x + w, y + h) Else g.DrawRectangle(pen, Math.Min(x, x + w), Math.Min(y, y + h), Math.Abs(w), Math.Abs(h))
+                        End Using
+                    Case ItemKind.Fill
+                        Using brush As New SolidBrush(it.Color)
+                            g.FillRectangle(brush, Math.Min(x, x + w), Math.Min(y, y + h), Math.Abs(w), Math.Abs(h))
+                        End Using
+                    Case ItemKind.Image
+                        Using picture As Bitmap = it.Image.ToBitmap()
+                            Dim state As Drawing2D.GraphicsState = g.Save()
+                            g.SetClip(New RectangleF(x, y, w, h))
+                            g.DrawImage(picture, it.ImageX * dpi, it.ImageY * dpi, it.ImageW * dpi, it.ImageH * dpi)
+                            g.Restore(state)
+                        End Using
+                End Select
+            Next
+        End Sub
+
+        ''' <summary>One line of text with its baseline 0.9 of the font size below its top, narrowed to the width W the layout measured when the screen font is wider.</summary>
+        Private Shared Sub DrawText(g As Graphics, it As PageItem, x As Single, y As Single, w As Single, dpi As Single)
+            If String.IsNullOrEmpty(it.Text) Then Return
+            Dim style As FontStyle = If(it.Style.Bold, FontStyle.Bold, FontStyle.Regular) Or If(it.Style.Italic, FontStyle.Italic, FontStyle.Regular) Or If(it.Style.Underline, FontStyle.Underline, FontStyle.Regular)
+            Dim sizePx As Single = Math.Max(1.0F, it.Style.Size / 72 * dpi)
+            Dim created As Font
+            Try
+                created = New Font(it.Style.Family, sizePx, style, GraphicsUnit.Pixel)
+            Catch ex As ArgumentException
+                created = New Font(FontFamily.GenericSansSerif, sizePx, style, GraphicsUnit.Pixel)
+            End Try
+            Using font As Font = created, brush As New SolidBrush(it.Color)
+                Dim ascent As Single = font.Size * font.FontFamily.GetCellAscent(style) / font.FontFamily.GetEmHeight(style)
+                Dim measured As Single = g.MeasureString(it.Text, font, PointF.Empty, StringFormat.GenericTypographic).Width
+                Dim state As Drawing2D.GraphicsState = g.Save()
+                g.TranslateTransform(x, y + 0.9F * sizePx - ascent)
+                If measured > w AndAlso w > 0 Then g.ScaleTransform(w / measured, 1)
+                g.DrawString(it.Text, font, brush, 0, 0, StringFormat.GenericTypographic)
+                g.Restore(state)
+            End Using
+        End Sub
     End Class
 
     Friend Enum ItemKind
@@ -92,6 +148,17 @@ Namespace DataDynamics.ActiveReports.Document
                 Return Nothing
             End Try
             Return Nothing
+        End Function
+
+        Public Function ToBitmap() As Bitmap
+            Dim bmp As New Bitmap(Width, Height)
+            For y As Integer = 0 To Height - 1
+                For x As Integer = 0 To Width - 1
+                    Dim i As Integer = (y * Width + x) * 3
+                    bmp.SetPixel(x, y, Color.FromArgb(Rgb(i), Rgb(i + 1), Rgb(i + 2)))
+                Next
+            Next
+            Return bmp
         End Function
 
         Private Shared Function FromBitmap(bmp As Bitmap) As RasterImage

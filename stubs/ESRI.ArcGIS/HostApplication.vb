@@ -94,6 +94,42 @@ Namespace ESRI.ArcGIS.Framework
         End Property
     End Class
 
+    ''' <summary>The running ArcMap, for code that is given no application: every member is that of HostApplication.Current.</summary>
+    Public Class AppRef
+        Implements IApplication
+
+        Public ReadOnly Property Document As IDocument Implements IApplication.Document
+            Get
+                Return HostApplication.Current.Document
+            End Get
+        End Property
+
+        Public ReadOnly Property StatusBar As IStatusBar Implements IApplication.StatusBar
+            Get
+                Return HostApplication.Current.StatusBar
+            End Get
+        End Property
+
+        Public ReadOnly Property hWnd As Integer Implements IApplication.hWnd
+            Get
+                Return HostApplication.Current.hWnd
+            End Get
+        End Property
+
+        Public Property Caption As String Implements IApplication.Caption
+            Get
+                Return HostApplication.Current.Caption
+            End Get
+            Set(value As String)
+                HostApplication.Current.Caption = value
+            End Set
+        End Property
+
+        Public Function FindExtensionByCLSID(ByVal extensionCLSID As UID) As IExtension Implements IApplication.FindExtensionByCLSID
+            Return HostApplication.Current.FindExtensionByCLSID(extensionCLSID)
+        End Function
+    End Class
+
 End Namespace
 
 Namespace ESRI.ArcGIS.ArcMapUI
