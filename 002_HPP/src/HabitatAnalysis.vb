@@ -135,6 +135,7 @@ Public Class HabitatAnalysis
     Private Sub New(settings As HabitatAnalysisSettings, pApp As IApplication, hWnd As Integer)
         _settings = settings
         _pApp = pApp
+        _hWnd = hWnd
         _map = DirectCast(pApp.Document, IMxDocument).FocusMap
     End Sub
 
@@ -1038,7 +1039,7 @@ Public Class HabitatAnalysis
     Private Sub CalcPresenceAbsence(customAnalysis As HabitatAnalysisSettings.CustomAnalysis)
         ' Determines whether any of the given features intersect the given habitat
         Dim cntr As Integer
-        Dim pProgFrm As New ProgressHelper(_habitatCount, customAnalysis.analysisType & ": " & customAnalysis.layerName, _hWnd, Nothing)
+        Dim pProgFrm As New ProgressHelper(3 + _habitatCount, customAnalysis.analysisType & ": " & customAnalysis.layerName, _hWnd, Nothing)
         Try
             pProgFrm.Advance("Checking/creating analysis field(s)...")
             If (MapUtil.TableUtil.hasFields(_pHabitatFeatureClass, {customAnalysis.fieldName, customAnalysis.fieldName & "_01"})) Then

@@ -42,6 +42,7 @@ Public Class HabitatAnalysisWizard
                 .patchLayerFile = MapUtil.getLayerFileName(Me.cboPatchLayerName.Text, _pApp)
                 .useSelectedPatches = Me.chkPatchUseSelected.Checked
                 .appendAnalyses = Me.chkAppendAnalyses.Checked
+                .overwriteExistingAnalyses = Me.chkOverwriteExisting.Checked
                 .distanceUnits = Me.cboDistanceUnits.Text
                 .areaUnits = Me.cboAreaUnits.Text
                 .calculatePerimeterAreaRatio = Me.chkPerimArea.Checked
@@ -147,6 +148,7 @@ Public Class HabitatAnalysisWizard
 
                 Me.chkPatchUseSelected.Checked = analysisSettingInstance.useSelectedPatches
                 Me.chkAppendAnalyses.Checked = analysisSettingInstance.appendAnalyses
+                Me.chkOverwriteExisting.Checked = analysisSettingInstance.overwriteExistingAnalyses
                 ' Unit text that is not in the list gives -1, which clears the selection. The
                 ' General page then makes the user choose a unit.
                 Me.cboDistanceUnits.SelectedIndex = Me.cboDistanceUnits.FindStringExact(analysisSettingInstance.distanceUnits)
@@ -187,6 +189,8 @@ Public Class HabitatAnalysisWizard
 
                 Me.txtOutputLocation.Text = analysisSettingInstance.outputPatchFile
                 Me.chkAddToMap.Checked = analysisSettingInstance.addToMap
+                Me.chkGenerateKml.Checked = analysisSettingInstance.generateKml
+                Me.txtKmlFile.Text = analysisSettingInstance.kmlFile
 
                 Me.chkGenerateReport.Checked = analysisSettingInstance.generateReport
                 Me.txtReportFile.Text = analysisSettingInstance.reportFile
@@ -843,6 +847,7 @@ Public Class HabitatAnalysisWizard
                     .Text = settings.outputPatchName
                     .SubItems.Add(dlg.FileName)
                     .SubItems.Add(settings.dateCreated)
+                    .SubItems.Add(settings.processingTime)
                 End With
                 Me.lstSettingsFiles.Items.Add(item)
 

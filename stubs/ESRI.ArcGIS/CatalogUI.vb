@@ -67,7 +67,9 @@ Namespace ESRI.ArcGIS.CatalogUI
                 Dim item As String = ItemPath(chosen, ObjectFilter)
                 If item IsNot Nothing Then
                     Remember(LayerFactory.ParentPart(item))
-                    selection = New EnumGxObject({New GxObject(item)})
+                    ' The item is named as on Windows, its location and name joined by a backslash, so
+                    ' that callers splitting at the last backslash (MapUtil.SplitWorkspaceName) find both.
+                    selection = New EnumGxObject({New GxObject(LayerFactory.ParentPart(item) & "\" & LayerFactory.LastPart(item))})
                     Return True
                 End If
                 If Answer IsNot Nothing Then Throw New ArgumentException("GxDialog: " & chosen & " is not one of the " & FilterName(ObjectFilter))
