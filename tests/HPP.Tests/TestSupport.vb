@@ -4,9 +4,9 @@ Imports NetTopologySuite.Features
 Imports NetTopologySuite.Geometries
 
 ''' <summary>
-''' Answers the modal windows (message boxes, dialogs) that the code under test opens on this thread:
-''' each one's caption and text are recorded, then the button named by Answer is pressed, or the
-''' window is closed.
+''' Answers the modal windows (message boxes, dialogs) that the code under test opens on this thread,
+''' the last opened first: each one's caption and text are recorded, then the button named by Answer
+''' is pressed, or the window is closed.
 ''' </summary>
 Public Class Dialogs
     Implements IDisposable
@@ -24,7 +24,7 @@ Public Class Dialogs
     End Sub
 
     Private Sub Tick(ByVal sender As Object, ByVal e As EventArgs)
-        For Each window As Form In Application.OpenForms.Cast(Of Form).ToList()
+        For Each window As Form In Application.OpenForms.Cast(Of Form).Reverse()
             If Not window.Modal OrElse Not window.Visible Then Continue For
             Seen.Add(window.Text & ": " & TextOf(window))
             If Not OnShown Is Nothing Then OnShown(window)
