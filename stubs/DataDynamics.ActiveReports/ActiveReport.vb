@@ -136,11 +136,7 @@ Namespace DataDynamics.ActiveReports
 
 #Region "Engine"
         Friend Shared Function SelectNodes(record As XmlNode, xpath As String) As List(Of XmlNode)
-            Try
-                Return record.SelectNodes(xpath).Cast(Of XmlNode)().ToList()
-            Catch ex As XPath.XPathException
-                Return record.ChildNodes.Cast(Of XmlNode)().Where(Function(n) n.Name = xpath).ToList()
-            End Try
+            Return record.SelectNodes(xpath).Cast(Of XmlNode)().ToList()
         End Function
 
         ''' <summary>The CSS properties for a control's Style over the "Normal" rule (and the rules it is based on).</summary>

@@ -8,7 +8,6 @@ Namespace DataDynamics.ActiveReports
 
     Public Enum BorderLineStyle
         None = 0
-        Solid = 1
     End Enum
 
     Public Enum PictureAlignment
@@ -94,15 +93,6 @@ Namespace DataDynamics.ActiveReports
 
         ''' <summary>Lays the control out for the current record (Nothing when the report has no data).</summary>
         Friend MustOverride Function Render(report As ActiveReport, record As XmlNode) As Rendered
-
-        Friend Sub AddBorder(r As Rendered)
-            Dim b As Border = Border
-            Dim h As Single = r.Height
-            If b.TopStyle <> BorderLineStyle.None Then r.Items.Add(PageItem.Line(Left, 0, Width, 0, 1, b.TopColor))
-            If b.BottomStyle <> BorderLineStyle.None Then r.Items.Add(PageItem.Line(Left, h, Width, 0, 1, b.BottomColor))
-            If b.LeftStyle <> BorderLineStyle.None Then r.Items.Add(PageItem.Line(Left, 0, 0, h, 1, b.LeftColor))
-            If b.RightStyle <> BorderLineStyle.None Then r.Items.Add(PageItem.Line(Left + Width, 0, 0, h, 1, b.RightColor))
-        End Sub
     End Class
 
     ''' <summary>A text control: its text is drawn wrapped at its width, in the "Normal" style rule plus its own Style.</summary>
@@ -110,7 +100,7 @@ Namespace DataDynamics.ActiveReports
         Inherits ARControl
 
         Public Property Style As String = ""
-        Public Overridable Property Text As String = ""
+        Public Property Text As String = ""
 
         Friend Overridable ReadOnly Property Grows As Boolean
             Get
@@ -126,7 +116,6 @@ Namespace DataDynamics.ActiveReports
             Dim r As New Rendered
             Dim laid As Single = TextLayout.Lay(r.Items, If(Text, ""), TextStyle(report), Left, Width, Height, Grows)
             r.Height = If(Grows, Math.Max(laid, If(ShrinkAllowed, 0, Height)), Height)
-            AddBorder(r)
             Return r
         End Function
 
@@ -177,7 +166,6 @@ Namespace DataDynamics.ActiveReports
                 r.Items.Add(PageItem.Line(Left + 0.02F + box * 0.3F, y + box * 0.85F, box * 0.55F, -box * 0.7F, 1.2F, Color.Black))
             End If
             TextLayout.Lay(r.Items, If(Text, ""), style, Left + 0.17F, Math.Max(0.1F, Width - 0.17F), Height, False)
-            AddBorder(r)
             Return r
         End Function
     End Class
@@ -186,31 +174,15 @@ Namespace DataDynamics.ActiveReports
     Public Class RichTextBox
         Inherits TextControl
 
-        Private _rtf As String
-
         Public Property AutoReplaceFields As Boolean
         Public Property CanShrink As Boolean
         Public Property Font As Font = New Font("Arial", 10)
         Public Property BackColor As Color
         Public Property ForeColor As Color = Color.Black
 
-        Public Property RTF As String
-            Get
-                Return _rtf
-            End Get
+        Public WriteOnly Property RTF As String
             Set(value As String)
-                _rtf = value
-                MyBase.Text = TextLayout.RtfToText(value)
-            End Set
-        End Property
-
-        Public Overrides Property Text As String
-            Get
-                Return MyBase.Text
-            End Get
-            Set(value As String)
-                _rtf = Nothing
-                MyBase.Text = value
+                Text = TextLayout.RtfToText(value)
             End Set
         End Property
 
@@ -222,13 +194,7 @@ Namespace DataDynamics.ActiveReports
 
         Friend Overrides Function TextStyle(report As ActiveReport) As TextStyle
             Dim f As Font = If(Font, New Font("Arial", 10))
-            Return New TextStyle With {.Family = f.Name, .Size = f.SizeInPoints, .Bold = f.Bold, .Italic = f.Italic, .Underline = f.Underline, .Color = If(ForeColor.IsEmpty, Color.Black, ForeColor)}
-        End Function
-
-        Friend Overrides Function Render(report As ActiveReport, record As XmlNode) As Rendered
-            Dim r As Rendered = MyBase.Render(report, record)
-            If Not BackColor.IsEmpty AndAlso BackColor.A > 0 Then r.Items.Insert(0, PageItem.Fill(Left, 0, Width, r.Height, BackColor))
-            Return r
+            Return New TextStyle With {.Family = f.Name, .Size = f.SizeInPoints, .Bold = f.Bold, .Italic = f.Italic, .Color = If(ForeColor.IsEmpty, Color.Black, ForeColor)}
         End Function
     End Class
 
@@ -301,7 +267,6 @@ Namespace DataDynamics.ActiveReports
                 Dim x As Single = If(PictureAlignment = PictureAlignment.TopRight, Left + Width - w, Left)
                 r.Items.Add(New PageItem With {.Kind = ItemKind.Image, .X = Left, .Y = 0, .W = Width, .H = Height, .Image = img, .ImageX = x, .ImageY = 0, .ImageW = w, .ImageH = h})
             End If
-            AddBorder(r)
             Return r
         End Function
     End Class
@@ -339,7 +304,6 @@ Namespace DataDynamics.ActiveReports
             r.Items.AddRange(band.Items.Select(Function(i) i.Shifted(Left, 0)))
             r.Breaks.AddRange(band.Breaks)
             r.Height = Math.Max(Height, band.Height)
-            AddBorder(r)
             Return r
         End Function
     End Class

@@ -39,10 +39,6 @@ Namespace DataDynamics.ActiveReports.Document
                         Using pen As New Pen(it.Color, Math.Max(1.0F, it.LineWeight / 72 * dpi))
                             If it.Kind = ItemKind.Line Then g.DrawLine(pen, x, y, x + w, y + h) Else g.DrawRectangle(pen, Math.Min(x, x + w), Math.Min(y, y + h), Math.Abs(w), Math.Abs(h))
                         End Using
-                    Case ItemKind.Fill
-                        Using brush As New SolidBrush(it.Color)
-                            g.FillRectangle(brush, Math.Min(x, x + w), Math.Min(y, y + h), Math.Abs(w), Math.Abs(h))
-                        End Using
                     Case ItemKind.Image
                         Using picture As Bitmap = it.Image.ToBitmap()
                             Dim state As Drawing2D.GraphicsState = g.Save()
@@ -57,7 +53,7 @@ Namespace DataDynamics.ActiveReports.Document
         ''' <summary>One line of text with its baseline 0.9 of the font size below its top, narrowed to the width W the layout measured when the screen font is wider.</summary>
         Private Shared Sub DrawText(g As Graphics, it As PageItem, x As Single, y As Single, w As Single, dpi As Single)
             If String.IsNullOrEmpty(it.Text) Then Return
-            Dim style As FontStyle = If(it.Style.Bold, FontStyle.Bold, FontStyle.Regular) Or If(it.Style.Italic, FontStyle.Italic, FontStyle.Regular) Or If(it.Style.Underline, FontStyle.Underline, FontStyle.Regular)
+            Dim style As FontStyle = If(it.Style.Bold, FontStyle.Bold, FontStyle.Regular) Or If(it.Style.Italic, FontStyle.Italic, FontStyle.Regular)
             Dim sizePx As Single = Math.Max(1.0F, it.Style.Size / 72 * dpi)
             Dim created As Font
             Try
@@ -81,7 +77,6 @@ Namespace DataDynamics.ActiveReports.Document
         Text
         Line
         Box
-        Fill
         Image
     End Enum
 
@@ -120,10 +115,6 @@ Namespace DataDynamics.ActiveReports.Document
 
         Public Shared Function Box(x As Single, y As Single, w As Single, h As Single, weight As Single, c As Color) As PageItem
             Return New PageItem With {.Kind = ItemKind.Box, .X = x, .Y = y, .W = w, .H = h, .LineWeight = weight, .Color = c}
-        End Function
-
-        Public Shared Function Fill(x As Single, y As Single, w As Single, h As Single, c As Color) As PageItem
-            Return New PageItem With {.Kind = ItemKind.Fill, .X = x, .Y = y, .W = w, .H = h, .Color = c}
         End Function
     End Class
 
@@ -176,11 +167,11 @@ Namespace DataDynamics.ActiveReports.Document
         End Function
     End Class
 
-    ''' <summary>A text style resolved from CSS-like declarations; PDF output uses the standard Helvetica, Times and Courier fonts.</summary>
+    ''' <summary>A text style resolved from CSS-like declarations; PDF output uses the standard Helvetica and Times fonts.</summary>
     Friend Class TextStyle
         Public Family As String = "Arial"
         Public Size As Single = 10
-        Public Bold, Italic, Underline As Boolean
+        Public Bold, Italic As Boolean
         Public Color As Color = Color.Black
         Public Align As String = "left"
         Public VAlign As String = "top"
@@ -193,12 +184,7 @@ Namespace DataDynamics.ActiveReports.Document
 
         Public ReadOnly Property PdfFont As String
             Get
-                Dim f As String = Family.ToLowerInvariant()
-                If f.Contains("times") OrElse f.Contains("serif") AndAlso Not f.Contains("sans") Then
-                    Return If(Bold, If(Italic, "Times-BoldItalic", "Times-Bold"), If(Italic, "Times-Italic", "Times-Roman"))
-                ElseIf f.Contains("courier") OrElse f.Contains("mono") Then
-                    Return "Courier" & If(Bold OrElse Italic, "-" & If(Bold, "Bold", "") & If(Italic, "Oblique", ""), "")
-                End If
+                If Family.ToLowerInvariant().Contains("times") Then Return If(Bold, If(Italic, "Times-BoldItalic", "Times-Bold"), If(Italic, "Times-Italic", "Times-Roman"))
                 Return "Helvetica" & If(Bold OrElse Italic, "-" & If(Bold, "Bold", "") & If(Italic, "Oblique", ""), "")
             End Get
         End Property
@@ -208,21 +194,14 @@ Namespace DataDynamics.ActiveReports.Document
             Dim v As String = Nothing
             If css.TryGetValue("font-family", v) Then s.Family = v.Split(","c)(0).Trim(" "c, "'"c, """"c)
             If css.TryGetValue("font-size", v) Then
-                Dim m As Match = Regex.Match(v, "^\s*([0-9.]+)\s*(pt|px|in)?", RegexOptions.IgnoreCase)
-                If m.Success Then s.Size = CSng(Double.Parse(m.Groups(1).Value, CultureInfo.InvariantCulture) * If(m.Groups(2).Value.ToLower() = "px", 0.75, If(m.Groups(2).Value.ToLower() = "in", 72, 1)))
+                Dim m As Match = Regex.Match(v, "^\s*([0-9.]+)")
+                If m.Success Then s.Size = CSng(Double.Parse(m.Groups(1).Value, CultureInfo.InvariantCulture))
             End If
-            If css.TryGetValue("font-weight", v) Then s.Bold = v.ToLower().StartsWith("bold") OrElse Val(v) >= 600
-            If css.TryGetValue("font-style", v) Then s.Italic = v.ToLower() = "italic" OrElse v.ToLower() = "oblique"
-            If css.TryGetValue("text-decoration", v) Then s.Underline = v.ToLower().Contains("underline")
+            If css.TryGetValue("font-weight", v) Then s.Bold = v.ToLower().StartsWith("bold")
+            If css.TryGetValue("font-style", v) Then s.Italic = v.ToLower() = "italic"
             If css.TryGetValue("text-align", v) Then s.Align = v.ToLower()
             If css.TryGetValue("vertical-align", v) Then s.VAlign = v.ToLower()
-            If css.TryGetValue("color", v) Then
-                Try
-                    s.Color = ColorTranslator.FromHtml(v)
-                Catch ex As Exception
-                    s.Color = Color.Black
-                End Try
-            End If
+            If css.TryGetValue("color", v) Then s.Color = ColorTranslator.FromHtml(v)
             Return s
         End Function
     End Class
@@ -235,7 +214,6 @@ Namespace DataDynamics.ActiveReports.Document
         ''' <summary>Width of text in points.</summary>
         Public Function Measure(text As String, style As TextStyle) As Single
             Dim font As String = style.PdfFont
-            If font.StartsWith("Courier") Then Return text.Length * 600 * style.Size / 1000
             Dim table As Short() = If(style.Bold, HelveticaBold, Helvetica)
             Dim sum As Integer = 0
             For Each c As Char In text
@@ -291,11 +269,11 @@ Namespace DataDynamics.ActiveReports.Document
             If Not canGrow AndAlso lines.Count * style.LineHeight > Math.Max(boxHeight, style.LineHeight) + 0.001 Then lines = Wrap(text, style, Single.MaxValue)
             Dim lh As Single = style.LineHeight
             Dim total As Single = lines.Count * lh
-            Dim y0 As Single = If(total >= boxHeight, 0, If(style.VAlign = "middle", (boxHeight - total) / 2, If(style.VAlign = "bottom", boxHeight - total, 0)))
+            Dim y0 As Single = If(total >= boxHeight OrElse style.VAlign <> "middle", 0, (boxHeight - total) / 2)
             For i As Integer = 0 To lines.Count - 1
                 If lines(i) = "" Then Continue For
                 Dim w As Single = Measure(lines(i), style) / 72
-                Dim dx As Single = If(style.Align = "center", (width - w) / 2, If(style.Align = "right", width - w, 0))
+                Dim dx As Single = If(style.Align = "right", width - w, 0)
                 items.Add(New PageItem With {.Kind = ItemKind.Text, .X = x + dx, .Y = y0 + i * lh, .W = w, .H = lh, .Text = lines(i), .Style = style, .Color = style.Color})
             Next
             Return total
@@ -353,7 +331,6 @@ Namespace DataDynamics.ActiveReports.DataSources
 
         Friend Function Records() As List(Of XmlNode)
             Dim path As String = FileURL
-            If path.StartsWith("file:", StringComparison.OrdinalIgnoreCase) Then path = New Uri(path).LocalPath
             If Not File.Exists(path) AndAlso IO.Path.DirectorySeparatorChar = "/"c Then path = path.Replace("\"c, "/"c)
             Dim doc As New XmlDocument
             Using s As Stream = File.OpenRead(path)
@@ -435,13 +412,12 @@ Namespace DataDynamics.ActiveReports.Export.Pdf
                         Dim baseline As Single = it.Y + 0.9F * size / 72
                         sb.Append("BT /F").Append(fonts.IndexOf(it.Style.PdfFont) + 1).Append(" ").Append(N(size)).Append(" Tf ").Append(Rgb(it.Color)).Append(" rg ")
                         sb.Append(px(it.X)).Append(" ").Append(py(baseline)).Append(" Td (").Append(Escape(it.Text)).Append(") Tj ET").Append(vbLf)
-                        If it.Style.Underline Then sb.Append("0.5 w ").Append(Rgb(it.Color)).Append(" RG ").Append(px(it.X)).Append(" ").Append(py(baseline + 0.1F * size / 72)).Append(" m ").Append(px(it.X + it.W)).Append(" ").Append(py(baseline + 0.1F * size / 72)).Append(" l S").Append(vbLf)
                     Case ItemKind.Line
                         sb.Append(N(If(it.LineWeight > 0, it.LineWeight, 0.5))).Append(" w ").Append(Rgb(it.Color)).Append(" RG ").Append(px(it.X)).Append(" ").Append(py(it.Y)).Append(" m ")
                         sb.Append(px(it.X + it.W)).Append(" ").Append(py(it.Y + it.H)).Append(" l S").Append(vbLf)
-                    Case ItemKind.Box, ItemKind.Fill
-                        If it.Kind = ItemKind.Box Then sb.Append(N(it.LineWeight)).Append(" w ").Append(Rgb(it.Color)).Append(" RG ") Else sb.Append(Rgb(it.Color)).Append(" rg ")
-                        sb.Append(px(it.X)).Append(" ").Append(py(it.Y + it.H)).Append(" ").Append(N(it.W * 72)).Append(" ").Append(N(it.H * 72)).Append(If(it.Kind = ItemKind.Box, " re S", " re f")).Append(vbLf)
+                    Case ItemKind.Box
+                        sb.Append(N(it.LineWeight)).Append(" w ").Append(Rgb(it.Color)).Append(" RG ")
+                        sb.Append(px(it.X)).Append(" ").Append(py(it.Y + it.H)).Append(" ").Append(N(it.W * 72)).Append(" ").Append(N(it.H * 72)).Append(" re S").Append(vbLf)
                     Case ItemKind.Image
                         sb.Append("q ").Append(px(it.X)).Append(" ").Append(py(it.Y + it.H)).Append(" ").Append(N(it.W * 72)).Append(" ").Append(N(it.H * 72)).Append(" re W n ")
                         sb.Append(N(it.ImageW * 72)).Append(" 0 0 ").Append(N(it.ImageH * 72)).Append(" ").Append(px(it.ImageX)).Append(" ").Append(py(it.ImageY + it.ImageH)).Append(" cm /Im").Append(images.IndexOf(it.Image) + 1).Append(" Do Q").Append(vbLf)
@@ -500,11 +476,7 @@ Namespace DDCssLib
         Friend ReadOnly Name As String
         Friend ReadOnly BaseName As String
 
-        Public Sub New(cssText As String, name As String)
-            Me.New(cssText, name, "")
-        End Sub
-
-        Public Sub New(cssText As String, name As String, baseName As String)
+        Public Sub New(cssText As String, name As String, Optional baseName As String = "")
             Css = cssText
             Me.Name = name
             Me.BaseName = If(baseName, "")

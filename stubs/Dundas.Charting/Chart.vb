@@ -14,7 +14,6 @@ Namespace Dundas.Charting.WinControl
         Inherits Control
         Implements ISupportInitialize
 
-        Private Shared ReadOnly DefaultColors As Color() = {Color.RoyalBlue, Color.SeaGreen, Color.Orange, Color.Firebrick, Color.MediumPurple, Color.Teal}
         Private _initializing As Boolean
         Private _dragArea As ChartArea
         Private _dragStartX As Integer
@@ -84,23 +83,21 @@ Namespace Dundas.Charting.WinControl
             ''' <summary>The column rectangles of a series' points (Nothing for points outside the view).</summary>
             Public Function Columns(s As Series, slot As Integer, slots As Integer) As RectangleF?()
                 Dim w As Double = Area.Spacing * s.PointWidth / slots
-                Dim secondary As Boolean = s.YAxisType = AxisType.Secondary
-                Dim ax As Axis = If(secondary, Area.AxisY2, Area.AxisY)
-                Dim baseY As Single = PY(Math.Max(ax.ViewMin, Math.Min(ax.ViewMax, 0)), secondary)
+                Dim ax As Axis = Area.AxisY
+                Dim baseY As Single = PY(Math.Max(ax.ViewMin, Math.Min(ax.ViewMax, 0)), False)
                 Return s.Points.Select(Function(p)
                                            Dim y As Double = p.YValue
                                            If Double.IsNaN(y) Then Return CType(Nothing, RectangleF?)
                                            Dim x0 As Double = p.XValue - Area.Spacing * s.PointWidth / 2 + w * slot
                                            Dim l As Single = PX(x0), r As Single = PX(x0 + w)
                                            If r < Plot.Left OrElse l > Plot.Right Then Return CType(Nothing, RectangleF?)
-                                           Dim t As Single = PY(y, secondary)
+                                           Dim t As Single = PY(y, False)
                                            Return New RectangleF(l, Math.Min(t, baseY), Math.Max(1, r - l), Math.Abs(baseY - t))
                                        End Function).ToArray()
             End Function
         End Class
 
-        Private Shared Function FormatValue(v As Double, format As String, stepSize As Double) As String
-            If format <> "" Then Return v.ToString(format)
+        Private Shared Function FormatValue(v As Double, stepSize As Double) As String
             Dim decimals As Integer = CInt(Math.Max(0, Math.Min(10, Math.Ceiling(-Math.Log10(If(stepSize > 0, stepSize, 1))) + 1)))
             Return Math.Round(v, decimals).ToString()
         End Function
@@ -108,7 +105,7 @@ Namespace Dundas.Charting.WinControl
         Private Shared Function AxisLabels(a As Axis, series As List(Of Series)) As List(Of KeyValuePair(Of Double, String))
             Dim result As New List(Of KeyValuePair(Of Double, String))
             Dim lo As Double = a.ViewMin, hi As Double = a.ViewMax
-            If Not a.LabelStyle.Enabled OrElse Double.IsNaN(lo) OrElse Double.IsNaN(hi) OrElse hi <= lo Then Return result
+            If Double.IsNaN(lo) OrElse Double.IsNaN(hi) OrElse hi <= lo Then Return result
             If a.Categorical Then
                 For Each p As DataPoint In series.SelectMany(Function(s) s.Points)
                     If p.AxisLabel <> "" AndAlso p.XValue >= lo AndAlso p.XValue <= hi AndAlso Not result.Any(Function(k) k.Key = p.XValue) Then result.Add(New KeyValuePair(Of Double, String)(p.XValue, p.AxisLabel))
@@ -119,30 +116,24 @@ Namespace Dundas.Charting.WinControl
             Dim origin As Double = If(a.MinimumSet, a.Minimum, 0)
             Dim v As Double = origin + Math.Ceiling((lo - origin) / st - 0.000001) * st
             Do While v <= hi + st * 0.000001
-                result.Add(New KeyValuePair(Of Double, String)(v, FormatValue(v, a.LabelStyle.Format, st)))
+                result.Add(New KeyValuePair(Of Double, String)(v, FormatValue(v, st)))
                 v += st
             Loop
             Return result
         End Function
 
-        Private Function LegendShown() As Legend
-            Return If(Legends.FirstOrDefault(Function(l) l.Enabled) IsNot Nothing AndAlso Series.Any(Function(s) s.Enabled), Legends.First(Function(l) l.Enabled), Nothing)
-        End Function
-
         Private Function Layouts(g As Graphics) As List(Of AreaLayout)
             Dim result As New List(Of AreaLayout)
             Dim bounds As New RectangleF(4, 4, Width - 8, Height - 8)
-            If LegendShown() IsNot Nothing Then bounds = New RectangleF(bounds.X, bounds.Y + Font.Height + 8, bounds.Width, bounds.Height - Font.Height - 8)
             Dim visible As List(Of ChartArea) = ChartAreas.Where(Function(a) a.Visible).ToList()
             For i As Integer = 0 To visible.Count - 1
                 Dim a As ChartArea = visible(i)
                 a.ReCalc()
                 Dim r As New RectangleF(bounds.X, bounds.Y + i * bounds.Height / visible.Count, bounds.Width, bounds.Height / visible.Count)
                 Dim ser As List(Of Series) = a.SeriesIn()
-                Dim l As New AreaLayout With {.Area = a,
-                    .ShowY2 = a.AxisY2.Enabled = AxisEnabled.True OrElse (a.AxisY2.Enabled = AxisEnabled.Auto AndAlso ser.Any(Function(s) s.YAxisType = AxisType.Secondary))}
-                l.XLabels = If(a.AxisX.Enabled = AxisEnabled.False, New List(Of KeyValuePair(Of Double, String)), AxisLabels(a.AxisX, ser))
-                l.YLabels = If(a.AxisY.Enabled = AxisEnabled.False, New List(Of KeyValuePair(Of Double, String)), AxisLabels(a.AxisY, ser))
+                Dim l As New AreaLayout With {.Area = a, .ShowY2 = a.AxisY2.Enabled = AxisEnabled.True}
+                l.XLabels = AxisLabels(a.AxisX, ser)
+                l.YLabels = AxisLabels(a.AxisY, ser)
                 l.Y2Labels = If(l.ShowY2, AxisLabels(a.AxisY2, ser), New List(Of KeyValuePair(Of Double, String)))
                 l.XLabelSizes = l.XLabels.Select(Function(k) g.MeasureString(k.Value, a.AxisX.LabelStyle.Font)).ToList()
                 Dim angle As Double = a.AxisX.LabelStyle.FontAngle * Math.PI / 180
@@ -179,8 +170,6 @@ Namespace Dundas.Charting.WinControl
             Dim whole As New Rectangle(0, 0, Width, Height)
             FillBack(g, whole, BackColor, BackGradientEndColor, BackGradientType)
             g.SmoothingMode = If(AntiAliasing = AntiAliasing.Graphics, SmoothingMode.AntiAlias, SmoothingMode.None)
-            Dim legend As Legend = LegendShown()
-            If legend IsNot Nothing Then DrawLegend(g, legend)
             For Each l As AreaLayout In Layouts(g)
                 DrawArea(g, l)
             Next
@@ -196,31 +185,6 @@ Namespace Dundas.Charting.WinControl
             Using brush As Brush = If(type = GradientType.TopBottom AndAlso Not endColor.IsEmpty, New LinearGradientBrush(r, c, endColor, LinearGradientMode.Vertical), CType(New SolidBrush(c), Brush))
                 g.FillRectangle(brush, r)
             End Using
-        End Sub
-
-        Private Function SeriesColor(s As Series) As Color
-            Return If(s.Color.IsEmpty, DefaultColors(Math.Max(0, Series.IndexOf(s)) Mod DefaultColors.Length), s.Color)
-        End Function
-
-        Private Sub DrawLegend(g As Graphics, legend As Legend)
-            Dim items As List(Of Series) = Series.Where(Function(s) s.Enabled).ToList()
-            Dim texts As List(Of String) = items.Select(Function(s) If(s.LegendText <> "", s.LegendText, s.Name)).ToList()
-            Dim total As Single = texts.Sum(Function(t) g.MeasureString(t, Font).Width + 24)
-            Dim r As New RectangleF(Math.Max(4, (Width - total) / 2), 4, total, Font.Height + 4)
-            FillBack(g, r, legend.BackColor, legend.BackGradientEndColor, GradientType.None)
-            If Not legend.BorderColor.IsEmpty Then
-                Using pen As New Pen(legend.BorderColor)
-                    g.DrawRectangle(pen, r.X, r.Y, r.Width, r.Height)
-                End Using
-            End If
-            Dim x As Single = r.X + 4
-            For i As Integer = 0 To items.Count - 1
-                Using brush As New SolidBrush(SeriesColor(items(i)))
-                    g.FillRectangle(brush, x, r.Y + 4, 10, r.Height - 8)
-                End Using
-                g.DrawString(texts(i), Font, Brushes.Black, x + 14, r.Y + 2)
-                x += g.MeasureString(texts(i), Font).Width + 24
-            Next
         End Sub
 
         Private Sub DrawArea(g As Graphics, l As AreaLayout)
@@ -265,8 +229,7 @@ Namespace Dundas.Charting.WinControl
                     If Not rects(i).HasValue Then Continue For
                     Dim pt As DataPoint = s.Points(i)
                     Dim r As RectangleF = rects(i).Value
-                    Dim c As Color = If(pt.Color.IsEmpty, SeriesColor(s), pt.Color)
-                    Using brush As Brush = If(pt.BackHatchStyle <> ChartHatchStyle.None, New HatchBrush(If(pt.BackHatchStyle = ChartHatchStyle.Percent90, HatchStyle.Percent90, HatchStyle.Percent50), If(pt.BackGradientEndColor.IsEmpty, Color.Black, pt.BackGradientEndColor), c), CType(New SolidBrush(c), Brush))
+                    Using brush As Brush = If(pt.BackHatchStyle <> ChartHatchStyle.None, New HatchBrush(HatchStyle.Percent90, pt.BackGradientEndColor, s.Color), CType(New SolidBrush(s.Color), Brush))
                         g.FillRectangle(brush, r)
                     End Using
                     If s.BorderStyle <> ChartDashStyle.NotSet AndAlso pt.BorderWidth > 0 Then
@@ -281,8 +244,8 @@ Namespace Dundas.Charting.WinControl
                 Dim rects As RectangleF?() = l.Columns(ser(k), k, ser.Count)
                 For i As Integer = 0 To rects.Length - 1
                     Dim pt As DataPoint = ser(k).Points(i)
-                    If Not rects(i).HasValue OrElse (pt.Label = "" AndAlso Not pt.ShowLabelAsValue) Then Continue For
-                    Dim text As String = If(pt.Label <> "", pt.Label, FormatValue(pt.YValue, "", If(pt.YValue = Math.Round(pt.YValue), 1, 0.01)))
+                    If Not rects(i).HasValue OrElse Not pt.ShowLabelAsValue Then Continue For
+                    Dim text As String = FormatValue(pt.YValue, If(pt.YValue = Math.Round(pt.YValue), 1, 0.01))
                     Dim f As Font = If(pt.Font, a.AxisX.LabelStyle.Font)
                     Dim sz As SizeF = g.MeasureString(text, f)
                     Dim r As RectangleF = rects(i).Value
@@ -305,8 +268,8 @@ Namespace Dundas.Charting.WinControl
                 If x >= p.Left AndAlso x <= p.Right Then DrawLine(g, Color.Red, x, p.Top, x, p.Bottom)
             End If
             ' axis lines, titles, border and zoom reset button
-            If a.AxisX.Enabled <> AxisEnabled.False Then DrawLine(g, Color.Black, p.Left, p.Bottom, p.Right, p.Bottom)
-            If a.AxisY.Enabled <> AxisEnabled.False Then DrawLine(g, Color.Black, p.Left, p.Top, p.Left, p.Bottom)
+            DrawLine(g, Color.Black, p.Left, p.Bottom, p.Right, p.Bottom)
+            DrawLine(g, Color.Black, p.Left, p.Top, p.Left, p.Bottom)
             If l.ShowY2 Then DrawLine(g, Color.Black, p.Right, p.Top, p.Right, p.Bottom)
             If a.AxisX.Title <> "" Then DrawText(g, a.AxisX.Title, a.AxisX.TitleFont, p.Left + p.Width / 2, l.Plot.Bottom + (Height - 4 - l.Plot.Bottom) - g.MeasureString(a.AxisX.Title, a.AxisX.TitleFont).Height, StringAlignment.Center, StringAlignment.Near, 0)
             If a.AxisY.Title <> "" Then DrawText(g, a.AxisY.Title, a.AxisY.TitleFont, 4, p.Top + p.Height / 2, StringAlignment.Center, StringAlignment.Near, -90)

@@ -18,7 +18,6 @@ Namespace Dundas.Charting.WinControl
     End Enum
 
     Public Enum ChartColorPalette
-        None
         Dundas
     End Enum
 
@@ -51,11 +50,6 @@ Namespace Dundas.Charting.WinControl
         [False]
     End Enum
 
-    Public Enum AxisType
-        Primary
-        Secondary
-    End Enum
-
     ''' <summary>A collection of named chart elements; its string indexer finds an element by name and throws when there is none.</summary>
     Public Class ChartCollection(Of T As Class)
         Inherits Collection(Of T)
@@ -72,22 +66,11 @@ Namespace Dundas.Charting.WinControl
 
         Default Public Overloads ReadOnly Property Item(name As String) As T
             Get
-                Dim found As T = FindByName(name)
-                If found Is Nothing Then Throw New ArgumentException("No chart element named '" & name & "' in the collection.")
-                Return found
+                Dim i As Integer = IndexOf(name)
+                If i < 0 Then Throw New ArgumentException("No chart element named '" & name & "' in the collection.")
+                Return Items(i)
             End Get
         End Property
-
-        Public Function FindByName(name As String) As T
-            Dim i As Integer = IndexOf(name)
-            Return If(i < 0, Nothing, Items(i))
-        End Function
-
-        Public Overloads Function Remove(name As String) As Boolean
-            Dim i As Integer = IndexOf(name)
-            If i >= 0 Then RemoveAt(i)
-            Return i >= 0
-        End Function
 
         Public Overloads Function IndexOf(name As String) As Integer
             For i As Integer = 0 To Count - 1
@@ -99,12 +82,6 @@ Namespace Dundas.Charting.WinControl
         Protected Overrides Sub InsertItem(index As Integer, item As T)
             If IndexOf(_nameOf(item)) >= 0 AndAlso _nameOf(item) <> "" Then Throw New ArgumentException("A chart element named '" & _nameOf(item) & "' already exists.")
             MyBase.InsertItem(index, item)
-            _attach?.Invoke(item)
-            Owner.Invalidate()
-        End Sub
-
-        Protected Overrides Sub SetItem(index As Integer, item As T)
-            MyBase.SetItem(index, item)
             _attach?.Invoke(item)
             Owner.Invalidate()
         End Sub
@@ -186,8 +163,6 @@ Namespace Dundas.Charting.WinControl
         Public Property Font As Font = New Font("Arial", 8)
         Public Property FontAngle As Integer
         Public Property OffsetLabels As Boolean
-        Public Property Format As String = ""
-        Public Property Enabled As Boolean = True
     End Class
 
     ''' <summary>The zoomed view of an axis. Zooming is done by the chart when the user drags over a zoomable axis.</summary>
@@ -269,10 +244,7 @@ Namespace Dundas.Charting.WinControl
             End Set
         End Property
 
-        Public Property Interval As Double
-            Get
-                Return If(_interval > 0, _interval, StepFor(Minimum, Maximum))
-            End Get
+        Public WriteOnly Property Interval As Double
             Set(value As Double)
                 _interval = value
                 Area?.Changed()
@@ -421,18 +393,13 @@ Namespace Dundas.Charting.WinControl
                 If AxisX.Margin OrElse lo = hi Then lo -= Spacing / 2 : hi += Spacing / 2
                 AxisX.AutoMin = lo : AxisX.AutoMax = hi
             End If
-            For Each pair In {Tuple.Create(AxisY, AxisType.Primary), Tuple.Create(AxisY2, AxisType.Secondary)}
-                Dim ys As List(Of Double) = ser.Where(Function(s) s.YAxisType = pair.Item2).SelectMany(Function(s) s.Points.Select(Function(p) p.YValue)).Where(Function(v) Not Double.IsNaN(v)).ToList()
-                If ys.Count = 0 AndAlso pair.Item2 = AxisType.Secondary Then
-                    AxisY2.AutoMin = AxisY.Minimum : AxisY2.AutoMax = AxisY.Maximum
-                    Continue For
-                End If
-                Dim lo As Double = Math.Min(0, If(ys.Count = 0, 0, ys.Min())), hi As Double = Math.Max(0, If(ys.Count = 0, 0, ys.Max()))
-                If hi = lo Then hi = lo + 1
-                Dim st As Double = Axis.NiceStep(hi - lo)
-                pair.Item1.AutoMin = Math.Floor(lo / st) * st
-                pair.Item1.AutoMax = Math.Ceiling(hi / st) * st
-            Next
+            Dim ys As List(Of Double) = ser.SelectMany(Function(s) s.Points.Select(Function(p) p.YValue)).Where(Function(v) Not Double.IsNaN(v)).ToList()
+            Dim ylo As Double = Math.Min(0, If(ys.Count = 0, 0, ys.Min())), yhi As Double = Math.Max(0, If(ys.Count = 0, 0, ys.Max()))
+            If yhi = ylo Then yhi = ylo + 1
+            Dim st As Double = Axis.NiceStep(yhi - ylo)
+            AxisY.AutoMin = Math.Floor(ylo / st) * st
+            AxisY.AutoMax = Math.Ceiling(yhi / st) * st
+            AxisY2.AutoMin = AxisY.Minimum : AxisY2.AutoMax = AxisY.Maximum
         End Sub
     End Class
 
@@ -454,7 +421,6 @@ Namespace Dundas.Charting.WinControl
         Public Property BorderStyle As ChartDashStyle = ChartDashStyle.Solid
         Public Property LegendText As String = ""
         Public Property ShowLabelAsValue As Boolean
-        Public Property YAxisType As AxisType
         Public ReadOnly Property Points As DataPointCollection
 
         Public Property Enabled As Boolean
@@ -493,12 +459,10 @@ Namespace Dundas.Charting.WinControl
 
     Public Class DataPoint
         Friend Owner As Series
-        Private _color As Color
         Private _endColor As Color
         Private _hatch As ChartHatchStyle
         Private _borderWidth As Integer?
         Private _showValue As Boolean?
-        Private _label As String = ""
 
         Public Property XValue As Double
         Public Property YValues As Double() = {0.0}
@@ -511,16 +475,6 @@ Namespace Dundas.Charting.WinControl
             Get
                 Return If(YValues Is Nothing OrElse YValues.Length = 0, Double.NaN, YValues(0))
             End Get
-        End Property
-
-        Public Property Color As Color
-            Get
-                Return _color
-            End Get
-            Set(value As Color)
-                _color = value
-                Owner?.Changed()
-            End Set
         End Property
 
         Public Property BackGradientEndColor As Color
@@ -562,17 +516,6 @@ Namespace Dundas.Charting.WinControl
                 Owner?.Changed()
             End Set
         End Property
-
-        ''' <summary>Text drawn above the column (literal text); when empty and ShowLabelAsValue is on, the Y value is drawn.</summary>
-        Public Property Label As String
-            Get
-                Return _label
-            End Get
-            Set(value As String)
-                _label = If(value, "")
-                Owner?.Changed()
-            End Set
-        End Property
     End Class
 
     Public Class DataPointCollection
@@ -590,12 +533,6 @@ Namespace Dundas.Charting.WinControl
             _series.Changed()
         End Sub
 
-        Protected Overrides Sub SetItem(index As Integer, item As DataPoint)
-            item.Owner = _series
-            MyBase.SetItem(index, item)
-            _series.Changed()
-        End Sub
-
         Protected Overrides Sub RemoveItem(index As Integer)
             MyBase.RemoveItem(index)
             _series.Changed()
@@ -606,16 +543,8 @@ Namespace Dundas.Charting.WinControl
             _series.Changed()
         End Sub
 
-        ''' <summary>Adds a point; a text X value becomes the point's AxisLabel and its X the point's number (1, 2, ...).</summary>
         Public Function AddXY(xValue As Object, yValue As Object) As Integer
-            Dim p As New DataPoint With {.YValues = {ToDouble(yValue)}}
-            If TypeOf xValue Is String Then
-                p.XValue = Count + 1
-                p.AxisLabel = CStr(xValue)
-            Else
-                p.XValue = ToDouble(xValue)
-            End If
-            Add(p)
+            Add(New DataPoint With {.XValue = ToDouble(xValue), .YValues = {ToDouble(yValue)}})
             Return Count - 1
         End Function
 

@@ -47,7 +47,6 @@ Namespace ESRI.ArcGIS.Carto
 
     Public Enum esriHTMLPopupStyle
         esriHTMLPopupStyleTwoColumnTable = 1
-        esriHPSTwoColumn = 1
     End Enum
 
     Public Interface IHTMLPopupInfo
@@ -85,28 +84,15 @@ Namespace ESRI.ArcGIS.Carto
         ReadOnly Property LayerCount As Integer
         ReadOnly Property Layer(ByVal index As Integer) As ILayer
         ReadOnly Property Layers(Optional ByVal uid As UID = Nothing, Optional ByVal recursive As Boolean = False) As IEnumLayer
-        ReadOnly Property SelectionCount As Integer
         Sub AddLayer(ByVal layer As ILayer)
         Sub DeleteLayer(ByVal layer As ILayer)
-        Sub MoveLayer(ByVal layer As ILayer, ByVal toIndex As Integer)
         Sub ClearSelection()
     End Interface
 
     Public Interface IActiveView
         Property Extent As IEnvelope
         Sub Refresh()
-        Sub PartialRefresh(ByVal phase As esriViewDrawPhase, ByVal data As Object, ByVal envelope As IEnvelope)
     End Interface
-
-    Public Enum esriViewDrawPhase
-        esriViewNone = 0
-        esriViewBackground = 1
-        esriViewGeography = 2
-        esriViewGeoSelection = 4
-        esriViewGraphics = 8
-        esriViewGraphicSelection = 16
-        esriViewForeground = 32
-    End Enum
 
     Public Delegate Sub IActiveViewEvents_SelectionChangedEventHandler()
     Public Delegate Sub IActiveViewEvents_ContentsChangedEventHandler()

@@ -216,9 +216,6 @@ Namespace ESRI.ArcGIS.Carto
             Return SourceTable.Select(If(selOption = esriSelectionOption.esriSelectionOptionEmpty, filter, WithDefinition(filter)), selType, selOption, selectionContainer)
         End Function
 
-        Public Function GetRow(ByVal oid As Integer) As IRow Implements ITable.GetRow
-            Return SourceTable.GetRow(oid)
-        End Function
 #End Region
 
         Private ReadOnly Property Source As IFeatureClass

@@ -45,10 +45,6 @@ Namespace ESRI.ArcGIS.DataSourcesRaster
         End Function
     End Class
 
-    Public Class RasterWorkspaceFactoryClass
-        Inherits RasterWorkspaceFactory
-    End Class
-
     ''' <summary>A folder of rasters; PathName has no trailing separator.</summary>
     Public Class RasterWorkspace
         Implements IWorkspace, IRasterWorkspace
@@ -61,11 +57,6 @@ Namespace ESRI.ArcGIS.DataSourcesRaster
                 Return _path
             End Get
         End Property
-        ''' <summary>The grid name.asc (name given with or without ".asc") in this folder.</summary>
-        Public Function OpenRaster(name As String) As GridRaster
-            If Not name.EndsWith(".asc", StringComparison.OrdinalIgnoreCase) Then name &= ".asc"
-            Return GridRaster.Load(IO.Path.Combine(_path, name))
-        End Function
     End Class
 
     ''' <summary>
@@ -76,7 +67,7 @@ Namespace ESRI.ArcGIS.DataSourcesRaster
     ''' computed from its cells when they are whole numbers (Nothing for a floating-point grid).
     ''' </summary>
     Public Class GridRaster
-        Implements IRaster, IRasterProps, IGeoDataset, IRasterBandCollection, IRasterBand, IRasterDataset, IDataset
+        Implements IRaster, IRasterProps, IGeoDataset, IRasterBandCollection, IRasterBand, IDataset
 
         Private ReadOnly _cells As Double(,)
         Private _table As ITable

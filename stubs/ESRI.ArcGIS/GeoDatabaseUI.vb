@@ -84,8 +84,4 @@ Namespace ESRI.ArcGIS.GeoDatabaseUI
         End Function
     End Class
 
-    Public Class CalculatorClass
-        Inherits Calculator
-    End Class
-
 End Namespace

@@ -53,10 +53,6 @@ Namespace ESRI.ArcGIS.Geodatabase
         End Function
     End Class
 
-    Public Class FieldClass
-        Inherits Field
-    End Class
-
     ''' <summary>An ordered field list; FindField ignores case and gives -1 for a missing name.</summary>
     Public Class Fields
         Implements IFields, IFieldsEdit
@@ -96,18 +92,10 @@ Namespace ESRI.ArcGIS.Geodatabase
         End Sub
     End Class
 
-    Public Class FieldsClass
-        Inherits Fields
-    End Class
-
     Public Class GeometryDef
         Implements IGeometryDef, IGeometryDefEdit
         Public Property GeometryType As esriGeometryType = esriGeometryType.esriGeometryPolygon Implements IGeometryDef.GeometryType
         Public Property SpatialReference As ISpatialReference Implements IGeometryDef.SpatialReference
-    End Class
-
-    Public Class GeometryDefClass
-        Inherits GeometryDef
     End Class
 
     Public Class WorkspaceName
@@ -218,10 +206,6 @@ Namespace ESRI.ArcGIS.Geodatabase
         End Class
     End Class
 
-    Public Class DataStatisticsClass
-        Inherits DataStatistics
-    End Class
-
     Public Class StatisticsResults
         Implements IStatisticsResults
         Public Sub New(values As IList(Of Double))
@@ -325,18 +309,10 @@ Namespace ESRI.ArcGIS.Geodatabase
         End Sub
     End Class
 
-    Public Class XmlPropertySetClass
-        Inherits XmlPropertySet
-    End Class
-
     Public Class Pnt
         Implements IPnt
         Public Property X As Double Implements IPnt.X
         Public Property Y As Double Implements IPnt.Y
-    End Class
-
-    Public Class PntClass
-        Inherits Pnt
     End Class
 
 End Namespace

@@ -155,22 +155,6 @@ Namespace ESRI.ArcGIS.Geodatabase
             Return DirectCast(ws.CreateFeatureClass(name, fields, Nothing, Nothing, esriFeatureType.esriFTSimple, "Shape", ""), FileFeatureClass)
         End Function
 
-        ''' <summary>A class in memory only: an "OID" field, then the given fields (OID fields in them are skipped).</summary>
-        Public Shared Function CreateInMemory(name As String, fields As IFields, Optional workspace As IWorkspace = Nothing) As FileFeatureClass
-            Dim shapeType As esriGeometryType = esriGeometryType.esriGeometryNull
-            Dim sr As ISpatialReference = Nothing
-            For i As Integer = 0 To fields.FieldCount - 1
-                Dim gd = fields.Field(i).GeometryDef
-                If fields.Field(i).Type = esriFieldType.esriFieldTypeGeometry AndAlso gd IsNot Nothing Then shapeType = gd.GeometryType : sr = gd.SpatialReference
-            Next
-            Dim fc As New FileFeatureClass(New MemoryStore(), workspace, name, shapeType, sr, 1)
-            fc.AddFieldDefinition(New Field With {.Name = "OID", .Type = esriFieldType.esriFieldTypeOID, .Length = 4, .IsNullable = False, .Editable = False})
-            For i As Integer = 0 To fields.FieldCount - 1
-                If fields.Field(i).Type <> esriFieldType.esriFieldTypeOID Then fc.AddFieldDefinition(ESRI.ArcGIS.Geodatabase.Field.CopyOf(fields.Field(i)))
-            Next
-            Return fc
-        End Function
-
         Public Shared Sub SplitPath(path As String, ByRef folder As String, ByRef name As String)
             Dim p As String = path.Replace("\"c, IO.Path.DirectorySeparatorChar).Replace("/"c, IO.Path.DirectorySeparatorChar).TrimEnd(IO.Path.DirectorySeparatorChar)
             folder = WorkspaceName.TrimPath(IO.Path.GetDirectoryName(IO.Path.GetFullPath(p)))
@@ -373,16 +357,6 @@ Namespace ESRI.ArcGIS.Geodatabase
         Public Function GetDataRow(oid As Integer) As DataRow
             If OidIndex < 0 Then Return Nothing
             Return _data.Rows.Find(oid)
-        End Function
-
-        Public Function GetRow(oid As Integer) As IRow Implements ITable.GetRow
-            Return GetFeature(oid)
-        End Function
-
-        Public Function GetFeature(oid As Integer) As IFeature Implements IFeatureClass.GetFeature
-            Dim r = GetDataRow(oid)
-            If r Is Nothing Then Throw New ArgumentException("No row with OID " & oid & " in " & Name)
-            Return New FileRow(Me, r, Nothing)
         End Function
 
         Public Function CreateFeature() As IFeature Implements IFeatureClass.CreateFeature
@@ -766,14 +740,11 @@ Namespace ESRI.ArcGIS.Geodatabase
         Public Sub New(fc As FileFeatureClass, rows As List(Of DataRow), forUpdate As Boolean)
             _fc = fc
             _rows = rows
-            IsUpdate = forUpdate
             If forUpdate Then
                 _open = True
                 fc.CursorOpened()
             End If
         End Sub
-
-        Public ReadOnly Property IsUpdate As Boolean
 
         Friend ReadOnly Property IsOpenForUpdate As Boolean
             Get

@@ -5,9 +5,7 @@ Imports ESRI.ArcGIS.Geometry
 Namespace ESRI.ArcGIS.Geodatabase
 
     Public Enum esriDatasetType
-        esriDTAny = 1
         esriDTContainer = 2
-        esriDTFeatureDataset = 4
         esriDTFeatureClass = 5
         esriDTTable = 10
         esriDTRasterDataset = 12
@@ -32,9 +30,6 @@ Namespace ESRI.ArcGIS.Geodatabase
     Public Enum esriMetadataSyncAction
         esriMSAAccessed = 0
         esriMSAAlways = 1
-        esriMSACreated = 2
-        esriMSANotCreated = 3
-        esriMSAOverwrite = 4
     End Enum
 
     Public Enum esriSelectionOption
@@ -45,7 +40,6 @@ Namespace ESRI.ArcGIS.Geodatabase
 
     Public Enum esriSelectionType
         esriSelectionTypeIDSet = 1
-        esriSelectionTypeSnapshot = 2
         esriSelectionTypeHybrid = 3
     End Enum
 
@@ -67,7 +61,6 @@ Namespace ESRI.ArcGIS.Geodatabase
     Public Enum esriXmlSetPropertyAction
         esriXSPAAddOrReplace = 0
         esriXSPAAddIfNotExists = 1
-        esriXSPAAddDuplicate = 2
         esriXSPAReplace = 3
     End Enum
 
@@ -152,7 +145,6 @@ Namespace ESRI.ArcGIS.Geodatabase
         Function Update(filter As IQueryFilter, recycling As Boolean) As ICursor
         Function RowCount(filter As IQueryFilter) As Integer
         Function [Select](filter As IQueryFilter, selType As esriSelectionType, selOption As esriSelectionOption, selectionContainer As IWorkspace) As ISelectionSet
-        Function GetRow(oid As Integer) As IRow
     End Interface
 
     Public Interface IFeatureDataset
@@ -167,7 +159,6 @@ Namespace ESRI.ArcGIS.Geodatabase
         Function Search(filter As IQueryFilter, recycling As Boolean) As IFeatureCursor
         Function Update(filter As IQueryFilter, recycling As Boolean) As IFeatureCursor
         Function CreateFeature() As IFeature
-        Function GetFeature(oid As Integer) As IFeature
     End Interface
 
     Public Interface IDataset
@@ -254,9 +245,6 @@ Namespace ESRI.ArcGIS.Geodatabase
     End Interface
 
     Public Interface IRaster
-    End Interface
-
-    Public Interface IRasterDataset
     End Interface
 
     Public Interface IPnt

@@ -308,10 +308,6 @@ Namespace ESRI.ArcGIS.Geometry
         End Property
     End Class
 
-    Public Class PolylineClass
-        Inherits Polyline
-    End Class
-
     Public Class Point
         Inherits GeometryBase
         Implements IPoint
@@ -347,10 +343,6 @@ Namespace ESRI.ArcGIS.Geometry
         Public Sub PutCoords(x As Double, y As Double) Implements IPoint.PutCoords
             Nts = Factory.CreatePoint(New NG.Coordinate(x, y))
         End Sub
-    End Class
-
-    Public Class PointClass
-        Inherits Point
     End Class
 
     Public Class Multipoint

@@ -167,8 +167,4 @@ Namespace ESRI.ArcGIS.Geometry
         End Function
     End Class
 
-    Public Class SpatialReferenceEnvironmentClass
-        Inherits SpatialReferenceEnvironment
-    End Class
-
 End Namespace

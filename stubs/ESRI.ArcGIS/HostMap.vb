@@ -61,17 +61,6 @@ Namespace ESRI.ArcGIS.Carto
             End Get
         End Property
 
-        ''' <summary>The number of selected features in all feature layers.</summary>
-        Public ReadOnly Property SelectionCount As Integer Implements IMap.SelectionCount
-            Get
-                Dim n As Integer = 0
-                For Each l As ILayer In _layers
-                    If TypeOf l Is IFeatureSelection AndAlso l.Valid Then n += CType(l, IFeatureSelection).SelectionSet.Count
-                Next
-                Return n
-            End Get
-        End Property
-
         ''' <summary>The coordinate system of the first layer added that has one (Nothing for an empty map).</summary>
         Public ReadOnly Property SpatialReference As ISpatialReference
             Get
@@ -97,12 +86,6 @@ Namespace ESRI.ArcGIS.Carto
             If Not _layers.Remove(layer) Then Return
             SetMap(layer, Nothing)
             RaiseEvent ItemDeleted(layer)
-            RaiseEvent ContentsChanged()
-        End Sub
-
-        Public Sub MoveLayer(ByVal layer As ILayer, ByVal toIndex As Integer) Implements IMap.MoveLayer
-            If Not _layers.Remove(layer) Then Throw New ArgumentException("The layer is not in the map.")
-            _layers.Insert(Math.Max(0, Math.Min(toIndex, _layers.Count)), layer)
             RaiseEvent ContentsChanged()
         End Sub
 
@@ -165,11 +148,7 @@ Namespace ESRI.ArcGIS.Carto
             RaiseEvent Refreshed(Me, EventArgs.Empty)
         End Sub
 
-        Public Sub PartialRefresh(ByVal phase As esriViewDrawPhase, ByVal data As Object, ByVal envelope As IEnvelope) Implements IActiveView.PartialRefresh
-            RaiseEvent Refreshed(Me, EventArgs.Empty)
-        End Sub
-
-        ''' <summary>Raised by Refresh and PartialRefresh, for a host window that shows the map's contents.</summary>
+        ''' <summary>Raised by Refresh, for a host window that shows the map's contents.</summary>
         Public Event Refreshed As EventHandler
     End Class
 

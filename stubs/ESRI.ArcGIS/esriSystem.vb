@@ -3,8 +3,6 @@ Namespace ESRI.ArcGIS.esriSystem
 
     Public Enum esriExtensionState
         esriESEnabled = 1
-        esriESDisabled = 2
-        esriESUnavailable = 4
     End Enum
 
     Public Enum esriUnits
@@ -19,8 +17,6 @@ Namespace ESRI.ArcGIS.esriSystem
 
     Public Enum esriProgressAnimationTypes
         esriProgressSpiral = 0
-        esriProgressGlobe = 1
-        esriDownloadFile = 2
     End Enum
 
     Public Interface IArray
