@@ -1,27 +1,11 @@
+''' <summary>
+''' The class list of the Unique scheme: the Simple scheme's list, with its own description.
+''' </summary>
 Public Class UniqueClassification
+    Inherits SimpleClassification
 
-    Private Sub btnSelectAll_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSelectAll.Click
-        setAllChecked(True)
+    Public Sub New()
+        Me.Label2.Text = "Each checked class stays a habitat class of its own, keeping its name and value."
+        Me.Name = "UniqueClassification"
     End Sub
-
-    Private Sub btnClearAll_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnClearAll.Click
-        setAllChecked(False)
-    End Sub
-
-    Private Sub setAllChecked(ByVal isChecked As Boolean)
-        For i As Integer = 0 To lstLandClasses.Items.Count - 1
-            lstLandClasses.SetItemChecked(i, isChecked)
-        Next
-    End Sub
-
-    Private Sub lstLandClasses_MouseMove(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles lstLandClasses.MouseMove
-        Dim idx As Integer = lstLandClasses.IndexFromPoint(e.X, e.Y)
-        ' Long class texts may not fit the list width, so they are shown in a tooltip.
-        If idx >= 0 AndAlso lstLandClasses.Items(idx).ToString.Length > 40 Then
-            If ToolTip1.GetToolTip(lstLandClasses) <> lstLandClasses.Items(idx).ToString Then ToolTip1.SetToolTip(lstLandClasses, lstLandClasses.Items(idx).ToString)
-        Else
-            ToolTip1.RemoveAll()
-        End If
-    End Sub
-
 End Class
