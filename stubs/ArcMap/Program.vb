@@ -69,7 +69,6 @@ Public Class MainWindow
         Controls.Add(status)
         Controls.Add(MenuBar)
         MainMenuStrip = MenuBar
-        app.MainWindow = Me
         AddHandler app.HostStatusBar.MessageChanged, Sub(pane As Integer, message As String) StatusLine.Text = message
         AddHandler app.Map.ContentsChanged, AddressOf ShowLayers
         ShowLayers()

@@ -98,7 +98,6 @@ Namespace DataDynamics.ActiveReports
         Inherits Component
         Implements ISupportInitialize
 
-        Friend Initializing As Boolean
         Private _document As New Global.DataDynamics.ActiveReports.Document.Document
 
         Public Event ReportStart As EventHandler
@@ -117,11 +116,9 @@ Namespace DataDynamics.ActiveReports
         End Property
 
         Public Sub BeginInit() Implements ISupportInitialize.BeginInit
-            Initializing = True
         End Sub
 
         Public Sub EndInit() Implements ISupportInitialize.EndInit
-            Initializing = False
         End Sub
 
         Public Sub Run()

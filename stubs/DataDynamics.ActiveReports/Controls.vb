@@ -42,8 +42,6 @@ Namespace DataDynamics.ActiveReports
     Public MustInherit Class ARControl
         Implements ISupportInitialize
 
-        Friend Initializing As Boolean
-
         Public Property Name As String = ""
         Public Property Left As Single
         Public Property Top As Single
@@ -72,11 +70,9 @@ Namespace DataDynamics.ActiveReports
         End Property
 
         Public Sub BeginInit() Implements ISupportInitialize.BeginInit
-            Initializing = True
         End Sub
 
         Public Sub EndInit() Implements ISupportInitialize.EndInit
-            Initializing = False
         End Sub
 
         Friend Overridable ReadOnly Property DesignTop As Single

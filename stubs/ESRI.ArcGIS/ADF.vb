@@ -9,31 +9,15 @@ Namespace ESRI.ArcGIS.ADF.BaseClasses
         Protected m_name As String
         Protected m_bitmap As System.Drawing.Bitmap
         Protected m_enabled As Boolean = True
-        Protected m_checked As Boolean
 
-        Public Overridable ReadOnly Property Category As String
-            Get
-                Return m_category
-            End Get
-        End Property
         Public Overridable ReadOnly Property Caption As String
             Get
                 Return m_caption
             End Get
         End Property
-        Public Overridable ReadOnly Property Message As String
-            Get
-                Return m_message
-            End Get
-        End Property
         Public Overridable ReadOnly Property Tooltip As String
             Get
                 Return m_toolTip
-            End Get
-        End Property
-        Public Overridable ReadOnly Property Name As String
-            Get
-                Return m_name
             End Get
         End Property
         Public Overridable ReadOnly Property Bitmap As System.Drawing.Bitmap
@@ -44,11 +28,6 @@ Namespace ESRI.ArcGIS.ADF.BaseClasses
         Public Overridable ReadOnly Property Enabled As Boolean
             Get
                 Return m_enabled
-            End Get
-        End Property
-        Public Overridable ReadOnly Property Checked As Boolean
-            Get
-                Return m_checked
             End Get
         End Property
 
@@ -66,9 +45,6 @@ Namespace ESRI.ArcGIS.ADF.BaseClasses
             Me.ProgId = progId
             Me.BeginsGroup = beginsGroup
         End Sub
-        Public Overrides Function ToString() As String
-            Return If(ItemType IsNot Nothing, ItemType.FullName, ProgId)
-        End Function
     End Class
 
     ''' <summary>What BaseToolbar and BaseMenu share: the items recorded by AddItem/BeginGroup, in order.</summary>
@@ -109,24 +85,18 @@ End Namespace
 
 Namespace ESRI.ArcGIS.ADF.CATIDs
 
-    ''' <summary>Component category registration; no registry here, so the keys are kept in memory.</summary>
+    ''' <summary>Component category registration; there is no registry here, so it does nothing.</summary>
     Public Class MxCommands
-        Public Shared ReadOnly RegisteredKeys As New List(Of String)
         Public Shared Sub Register(ByVal regKey As String)
-            If Not RegisteredKeys.Contains(regKey) Then RegisteredKeys.Add(regKey)
         End Sub
         Public Shared Sub Unregister(ByVal regKey As String)
-            RegisteredKeys.Remove(regKey)
         End Sub
     End Class
 
     Public Class MxCommandBars
-        Public Shared ReadOnly RegisteredKeys As New List(Of String)
         Public Shared Sub Register(ByVal regKey As String)
-            If Not RegisteredKeys.Contains(regKey) Then RegisteredKeys.Add(regKey)
         End Sub
         Public Shared Sub Unregister(ByVal regKey As String)
-            RegisteredKeys.Remove(regKey)
         End Sub
     End Class
 

@@ -51,14 +51,12 @@ Namespace ESRI.ArcGIS.Carto
         ''' <summary>"Shapefile Feature Class" for a shapefile, "File Geodatabase Feature Class" for a class in a .gdb folder.</summary>
         Public ReadOnly Property DataSourceType As String Implements IFeatureLayer.DataSourceType
             Get
-                If FileSource IsNot Nothing Then Return FileSource.DataSourceType
-                Return If(Dataset.Workspace.PathName.EndsWith(".gdb", StringComparison.OrdinalIgnoreCase), "File Geodatabase Feature Class", "Shapefile Feature Class")
+                Return FileSource.DataSourceType
             End Get
         End Property
 
         Public Function Search(ByVal queryFilter As IQueryFilter, ByVal recycling As Boolean) As IFeatureCursor Implements IFeatureLayer.Search
-            If FileSource IsNot Nothing Then Return FileSource.SearchEx(queryFilter, _definition)
-            Return Source.Search(WithDefinition(queryFilter), recycling)
+            Return FileSource.SearchEx(queryFilter, _definition)
         End Function
 
         Public ReadOnly Property ShapeType As esriGeometryType Implements IFeatureLayer2.ShapeType
@@ -194,26 +192,20 @@ Namespace ESRI.ArcGIS.Carto
         End Property
 
         Public Function SearchTable(ByVal filter As IQueryFilter, ByVal recycling As Boolean) As ICursor Implements ITable.Search
-            If FileSource IsNot Nothing Then Return FileSource.SearchEx(filter, _definition)
-            Return SourceTable.Search(WithDefinition(filter), recycling)
+            Return FileSource.SearchEx(filter, _definition)
         End Function
 
         Public Function Update(ByVal filter As IQueryFilter, ByVal recycling As Boolean) As ICursor Implements ITable.Update
-            If FileSource IsNot Nothing Then Return FileSource.SearchEx(filter, _definition, Nothing, True)
-            Return SourceTable.Update(WithDefinition(filter), recycling)
+            Return FileSource.SearchEx(filter, _definition, Nothing, True)
         End Function
 
         Public Function RowCount(ByVal filter As IQueryFilter) As Integer Implements ITable.RowCount
-            If FileSource IsNot Nothing Then Return FileSource.RowCountEx(filter, _definition)
-            Return SourceTable.RowCount(WithDefinition(filter))
+            Return FileSource.RowCountEx(filter, _definition)
         End Function
 
         Public Function [Select](ByVal filter As IQueryFilter, ByVal selType As esriSelectionType, ByVal selOption As esriSelectionOption, ByVal selectionContainer As IWorkspace) As ISelectionSet Implements ITable.Select
-            If FileSource IsNot Nothing AndAlso selOption <> esriSelectionOption.esriSelectionOptionEmpty Then
-                Dim sel As SelectionSet = FileSource.SelectEx(filter, _definition)
-                Return If(selOption = esriSelectionOption.esriSelectionOptionOnlyOne, New SelectionSet(FileSource, sel.IDs.Take(1)), sel)
-            End If
-            Return SourceTable.Select(If(selOption = esriSelectionOption.esriSelectionOptionEmpty, filter, WithDefinition(filter)), selType, selOption, selectionContainer)
+            If selOption <> esriSelectionOption.esriSelectionOptionEmpty Then Return FileSource.SelectEx(filter, _definition)
+            Return SourceTable.Select(filter, selType, selOption, selectionContainer)
         End Function
 
 #End Region
@@ -225,7 +217,7 @@ Namespace ESRI.ArcGIS.Carto
             End Get
         End Property
 
-        ''' <summary>The feature class when it is the file-backed one, whose queries take the definition expression as an extra where clause.</summary>
+        ''' <summary>The feature class (always the file-backed one), whose queries take the definition expression as an extra where clause.</summary>
         Private ReadOnly Property FileSource As FileFeatureClass
             Get
                 Return TryCast(Source, FileFeatureClass)
@@ -243,12 +235,6 @@ Namespace ESRI.ArcGIS.Carto
                 Return CType(Source, IDataset)
             End Get
         End Property
-
-        ''' <summary>The filter for a feature class that cannot take the definition expression as an extra where clause.</summary>
-        Private Function WithDefinition(ByVal filter As IQueryFilter) As IQueryFilter
-            If _definition.Trim.Length = 0 Then Return filter
-            Throw New NotSupportedException("A definition expression on a layer over " & Source.GetType().Name)
-        End Function
     End Class
 
     Public Class FeatureLayerClass

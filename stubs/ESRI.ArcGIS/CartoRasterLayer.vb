@@ -17,8 +17,6 @@ Namespace ESRI.ArcGIS.Carto
         Private _raster As GridRaster
         Private _stamp As String
 
-        Friend Property Map As HostMap
-
         Public Property Name As String Implements ILayer.Name
             Get
                 Return _name
@@ -32,8 +30,7 @@ Namespace ESRI.ArcGIS.Carto
 
         Public ReadOnly Property Valid As Boolean Implements ILayer.Valid
             Get
-                If FilePath Is Nothing Then Return _raster IsNot Nothing
-                Return IO.File.Exists(LocalPath)
+                Return FilePath IsNot Nothing AndAlso IO.File.Exists(LocalPath)
             End Get
         End Property
 
@@ -49,15 +46,10 @@ Namespace ESRI.ArcGIS.Carto
             _raster = Nothing
         End Sub
 
-        ''' <summary>A GridRaster is taken as it is (a grid in memory too); another dataset by its workspace folder and name.</summary>
+        ''' <summary>A GridRaster of a grid file is taken as it is; another dataset by its workspace folder and name.</summary>
         Public Sub CreateFromDataset(ByVal rasterDataset As IDataset) Implements IRasterLayer.CreateFromDataset
             Dim g = TryCast(rasterDataset, GridRaster)
-            If g Is Nothing OrElse g.FilePath IsNot Nothing Then
-                CreateFromFilePath(If(g IsNot Nothing, g.FilePath, rasterDataset.Workspace.PathName & "\" & rasterDataset.Name))
-            Else
-                _FilePath = Nothing
-                _name = rasterDataset.Name
-            End If
+            CreateFromFilePath(If(g IsNot Nothing, g.FilePath, rasterDataset.Workspace.PathName & "\" & rasterDataset.Name))
             If g IsNot Nothing Then
                 _raster = g
                 _stamp = FileStamp()
@@ -72,10 +64,7 @@ Namespace ESRI.ArcGIS.Carto
         ''' <summary>The layer's GridRaster (IRaster, IRasterProps, IGeoDataset, IRasterBandCollection).</summary>
         Public ReadOnly Property Raster As IRaster Implements IRasterLayer.Raster
             Get
-                If FilePath Is Nothing Then
-                    If _raster Is Nothing Then Throw New InvalidOperationException("The raster layer has no data source")
-                    Return _raster
-                End If
+                If FilePath Is Nothing Then Throw New InvalidOperationException("The raster layer has no data source")
                 Dim stamp As String = FileStamp()
                 If _raster Is Nothing OrElse stamp <> _stamp Then
                     _raster = GridRaster.Load(FilePath)

@@ -6,13 +6,9 @@ Namespace ESRI.ArcGIS.Catalog
 
     Public Interface IGxObject
         ReadOnly Property FullName As String
-        ReadOnly Property Name As String
-        ReadOnly Property BaseName As String
-        ReadOnly Property Category As String
     End Interface
 
     Public Interface IEnumGxObject
-        Sub Reset()
         Function [Next]() As IGxObject
     End Interface
 

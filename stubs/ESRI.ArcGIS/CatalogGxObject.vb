@@ -17,28 +17,6 @@ Namespace ESRI.ArcGIS.Catalog
 
         Public ReadOnly Property FullName As String Implements IGxObject.FullName
 
-        Public ReadOnly Property Name As String Implements IGxObject.Name
-            Get
-                Return LayerFactory.LastPart(FullName)
-            End Get
-        End Property
-
-        Public ReadOnly Property BaseName As String Implements IGxObject.BaseName
-            Get
-                Return IO.Path.GetFileNameWithoutExtension(Name)
-            End Get
-        End Property
-
-        Public ReadOnly Property Category As String Implements IGxObject.Category
-            Get
-                If Name.EndsWith(".shp", StringComparison.OrdinalIgnoreCase) Then Return "Shapefile"
-                If LayerFactory.IsRasterPath(FullName) Then Return "Raster Dataset"
-                If Name.EndsWith(".gdb", StringComparison.OrdinalIgnoreCase) Then Return "File Geodatabase"
-                If LayerFactory.ParentPart(FullName).EndsWith(".gdb", StringComparison.OrdinalIgnoreCase) Then Return "File Geodatabase Feature Class"
-                Return "Folder"
-            End Get
-        End Property
-
         ''' <summary>The feature class (a shapefile or a file geodatabase class) the item names.</summary>
         Public ReadOnly Property Dataset As IDataset Implements IGxDataset.Dataset
             Get
@@ -54,9 +32,6 @@ Namespace ESRI.ArcGIS.Catalog
         Private _next As Integer
         Public Sub New(ByVal items As IEnumerable(Of IGxObject))
             _items = New List(Of IGxObject)(items)
-        End Sub
-        Public Sub Reset() Implements IEnumGxObject.Reset
-            _next = 0
         End Sub
         Public Function [Next]() As IGxObject Implements IEnumGxObject.Next
             If _next >= _items.Count Then Return Nothing

@@ -92,12 +92,6 @@ Namespace ESRI.ArcGIS.DataSourcesGDB
             Return DirectCast(OpenFeatureClass(name), ITable)
         End Function
 
-        ''' <summary>The names of the feature classes in the geodatabase.</summary>
-        Public Function FeatureClassNames() As List(Of String)
-            Return IO.Directory.GetFiles(PathName).Where(Function(f) f.EndsWith(Extension, StringComparison.OrdinalIgnoreCase)) _
-                .Select(Function(f) IO.Path.GetFileName(f).Substring(0, IO.Path.GetFileName(f).Length - Extension.Length)).ToList()
-        End Function
-
         ''' <summary>
         ''' Creates a class: OBJECTID, the shape field (type and spatial reference from its GeometryDef),
         ''' the attributes with full names and aliases, then Shape_Length/Shape_Area for lines/polygons.

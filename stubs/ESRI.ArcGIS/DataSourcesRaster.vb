@@ -12,8 +12,6 @@ Namespace ESRI.ArcGIS.DataSourcesRaster
         ReadOnly Property Extent As IEnvelope
         ReadOnly Property MeanCellSize As IPnt
         ReadOnly Property SpatialReference As ISpatialReference
-        ReadOnly Property Width As Integer
-        ReadOnly Property Height As Integer
     End Interface
 
     Public Interface IRasterBand
@@ -22,7 +20,6 @@ Namespace ESRI.ArcGIS.DataSourcesRaster
 
     Public Interface IRasterBandCollection
         Function Item(index As Integer) As IRasterBand
-        ReadOnly Property Count As Integer
     End Interface
 
     ''' <summary>Any existing folder is a raster workspace (rasters are ESRI ASCII grids, name.asc).</summary>
@@ -102,13 +99,13 @@ Namespace ESRI.ArcGIS.DataSourcesRaster
         Public Property IsInteger As Boolean
         Public ReadOnly Property SpatialReference As ISpatialReference Implements IRasterProps.SpatialReference, IGeoDataset.SpatialReference
 
-        Public ReadOnly Property Width As Integer Implements IRasterProps.Width
+        Public ReadOnly Property Width As Integer
             Get
                 Return _cells.GetLength(1)
             End Get
         End Property
 
-        Public ReadOnly Property Height As Integer Implements IRasterProps.Height
+        Public ReadOnly Property Height As Integer
             Get
                 Return _cells.GetLength(0)
             End Get
@@ -150,12 +147,6 @@ Namespace ESRI.ArcGIS.DataSourcesRaster
             If index <> 0 Then Throw New ArgumentOutOfRangeException(NameOf(index), "A grid has one band")
             Return Me
         End Function
-
-        Public ReadOnly Property Count As Integer Implements IRasterBandCollection.Count
-            Get
-                Return 1
-            End Get
-        End Property
 
         Public ReadOnly Property AttributeTable As ITable Implements IRasterBand.AttributeTable
             Get
@@ -258,34 +249,6 @@ Namespace ESRI.ArcGIS.DataSourcesRaster
             g.IsInteger = integral
             Return g
         End Function
-
-        ''' <summary>Writes the grid as an ESRI ASCII grid (NODATA_value -9999) with its .prj, and makes it this raster's file.</summary>
-        Public Sub Save(path As String)
-            path = IO.Path.GetFullPath(path.Replace("\"c, IO.Path.DirectorySeparatorChar))
-            Dim inv = Globalization.CultureInfo.InvariantCulture
-            Using w As New IO.StreamWriter(path, False, New Text.UTF8Encoding(False))
-                w.WriteLine("ncols " & Width.ToString(inv))
-                w.WriteLine("nrows " & Height.ToString(inv))
-                w.WriteLine("xllcorner " & XMin.ToString("R", inv))
-                w.WriteLine("yllcorner " & YMin.ToString("R", inv))
-                w.WriteLine("cellsize " & CellSize.ToString("R", inv))
-                w.WriteLine("NODATA_value -9999")
-                For r As Integer = 0 To Height - 1
-                    Dim sb As New Text.StringBuilder()
-                    For c As Integer = 0 To Width - 1
-                        If c > 0 Then sb.Append(" "c)
-                        Dim v As Double = _cells(r, c)
-                        sb.Append(If(Double.IsNaN(v), "-9999", If(IsInteger, Math.Round(v).ToString(inv), v.ToString("R", inv))))
-                    Next
-                    w.WriteLine(sb.ToString())
-                Next
-            End Using
-            Dim prj As String = path.Substring(0, path.Length - 4) & ".prj"
-            Dim wkt As String = SpatialReferenceBase.ToWkt(SpatialReference)
-            If wkt IsNot Nothing Then IO.File.WriteAllText(prj, wkt) Else If IO.File.Exists(prj) Then IO.File.Delete(prj)
-            FilePath = path
-            If _table IsNot Nothing AndAlso TypeOf DirectCast(_table, FileFeatureClass).Store Is MemoryStore Then _table = Nothing
-        End Sub
 
         Public ReadOnly Property Name As String Implements IDataset.Name
             Get

@@ -9,8 +9,6 @@ Namespace ESRI.ArcGIS.Framework
     Public Interface IApplication
         ReadOnly Property Document As IDocument
         ReadOnly Property StatusBar As IStatusBar
-        ReadOnly Property hWnd As Integer
-        Property Caption As String
         Function FindExtensionByCLSID(ByVal extensionCLSID As UID) As IExtension
     End Interface
 

@@ -55,13 +55,6 @@ Namespace ESRI.ArcGIS.Framework
                                           End Sub
         End Sub
 
-        ''' <summary>The window, for tests and hosts that look at it.</summary>
-        Public ReadOnly Property Window As Form
-            Get
-                Return _form
-            End Get
-        End Property
-
         Private Sub DoCancel()
             If Not _cancel.Enabled Then Return
             If _trackCancel IsNot Nothing Then _trackCancel.Cancel()
@@ -145,13 +138,6 @@ Namespace ESRI.ArcGIS.Framework
                 _message.Text = value
                 If _form.Visible Then _message.Refresh()
             End Set
-        End Property
-
-        ''' <summary>The bar's current position, between MinRange and MaxRange.</summary>
-        Public ReadOnly Property Position As Integer
-            Get
-                Return _position
-            End Get
         End Property
 
         Public Sub [Step]() Implements IStepProgressor.Step

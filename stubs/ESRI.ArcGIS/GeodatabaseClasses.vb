@@ -268,17 +268,7 @@ Namespace ESRI.ArcGIS.Geodatabase
         End Sub
 
         Public Sub SetPropertyX(name As String, value As Object, propType As esriXmlPropertyType, action As esriXmlSetPropertyAction, asAttribute As Boolean) Implements IXmlPropertySet2.SetPropertyX
-            Dim text As String = Convert.ToString(value, Globalization.CultureInfo.InvariantCulture)
-            If asAttribute Then
-                Dim parts = name.Trim("/"c).Split("/"c)
-                Dim parent = Find(String.Join("/", parts.Take(parts.Length - 1)), True)
-                parent.SetAttributeValue(parts.Last(), text)
-                Return
-            End If
-            Dim e = Find(name, action <> esriXmlSetPropertyAction.esriXSPAReplace)
-            If e Is Nothing Then Return
-            If action = esriXmlSetPropertyAction.esriXSPAAddIfNotExists AndAlso e.Value <> "" Then Return
-            e.Value = text
+            Find(name, True).Value = Convert.ToString(value, Globalization.CultureInfo.InvariantCulture)
         End Sub
 
         Public Sub SetProperty(name As String, value As Object) Implements IPropertySet.SetProperty
@@ -303,10 +293,6 @@ Namespace ESRI.ArcGIS.Geodatabase
             Next
             Return e
         End Function
-
-        Public Sub Save(fileName As String)
-            _doc.Save(fileName)
-        End Sub
     End Class
 
     Public Class Pnt

@@ -509,10 +509,6 @@ Namespace ESRI.ArcGIS.Geodatabase
             Select Case sf.SpatialRel
                 Case esriSpatialRelEnum.esriSpatialRelEnvelopeIntersects : Return Function(g) Not g.IsEmpty AndAlso env.Intersects(g.EnvelopeInternal)
                 Case esriSpatialRelEnum.esriSpatialRelContains : Return Function(g) Not g.IsEmpty AndAlso p.Contains(g)
-                Case esriSpatialRelEnum.esriSpatialRelWithin : Return Function(g) Not g.IsEmpty AndAlso p.Within(g)
-                Case esriSpatialRelEnum.esriSpatialRelTouches : Return Function(g) Not g.IsEmpty AndAlso p.Touches(g)
-                Case esriSpatialRelEnum.esriSpatialRelOverlaps : Return Function(g) Not g.IsEmpty AndAlso p.Overlaps(g)
-                Case esriSpatialRelEnum.esriSpatialRelCrosses : Return Function(g) Not g.IsEmpty AndAlso p.Crosses(g)
                 Case Else : Return Function(g) Not g.IsEmpty AndAlso p.Intersects(g)
             End Select
         End Function
@@ -556,9 +552,7 @@ Namespace ESRI.ArcGIS.Geodatabase
 
         Public Function [Select](filter As IQueryFilter, selType As esriSelectionType, selOption As esriSelectionOption, selectionContainer As IWorkspace) As ISelectionSet Implements ITable.Select
             If selOption = esriSelectionOption.esriSelectionOptionEmpty Then Return New SelectionSet(Me, Nothing)
-            Dim ids = QueryOids(filter)
-            If selOption = esriSelectionOption.esriSelectionOptionOnlyOne Then ids = ids.Take(1).ToList()
-            Return New SelectionSet(Me, ids)
+            Return New SelectionSet(Me, QueryOids(filter))
         End Function
 
         Public ReadOnly Property FeatureDataset As IFeatureDataset Implements IFeatureClass.FeatureDataset
@@ -644,12 +638,6 @@ Namespace ESRI.ArcGIS.Geodatabase
             Me.OID = oid
             If fc.OidIndex >= 0 Then _values(fc.OidIndex) = oid
         End Sub
-
-        Public ReadOnly Property Table As FileFeatureClass
-            Get
-                Return _fc
-            End Get
-        End Property
 
         Public ReadOnly Property OID As Integer Implements IRow.OID
 

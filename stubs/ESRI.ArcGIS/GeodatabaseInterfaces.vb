@@ -5,7 +5,6 @@ Imports ESRI.ArcGIS.Geometry
 Namespace ESRI.ArcGIS.Geodatabase
 
     Public Enum esriDatasetType
-        esriDTContainer = 2
         esriDTFeatureClass = 5
         esriDTTable = 10
         esriDTRasterDataset = 12
@@ -28,13 +27,11 @@ Namespace ESRI.ArcGIS.Geodatabase
     End Enum
 
     Public Enum esriMetadataSyncAction
-        esriMSAAccessed = 0
         esriMSAAlways = 1
     End Enum
 
     Public Enum esriSelectionOption
         esriSelectionOptionNormal = 1
-        esriSelectionOptionOnlyOne = 2
         esriSelectionOptionEmpty = 3
     End Enum
 
@@ -44,13 +41,8 @@ Namespace ESRI.ArcGIS.Geodatabase
     End Enum
 
     Public Enum esriSpatialRelEnum
-        esriSpatialRelUndefined = 0
         esriSpatialRelIntersects = 1
         esriSpatialRelEnvelopeIntersects = 2
-        esriSpatialRelTouches = 4
-        esriSpatialRelOverlaps = 5
-        esriSpatialRelCrosses = 6
-        esriSpatialRelWithin = 7
         esriSpatialRelContains = 8
     End Enum
 
@@ -60,8 +52,6 @@ Namespace ESRI.ArcGIS.Geodatabase
 
     Public Enum esriXmlSetPropertyAction
         esriXSPAAddOrReplace = 0
-        esriXSPAAddIfNotExists = 1
-        esriXSPAReplace = 3
     End Enum
 
     Public Interface IRow

@@ -5,7 +5,7 @@ Namespace ESRI.ArcGIS.Geodatabase
 
     ''' <summary>A workspace over a folder (PathName without a trailing separator); file names are matched without case.</summary>
     Public MustInherit Class FileWorkspace
-        Implements IWorkspace, IFeatureWorkspace, IDataset
+        Implements IWorkspace, IFeatureWorkspace
 
         Protected Sub New(path As String)
             PathName = WorkspaceName.TrimPath(path)
@@ -26,32 +26,6 @@ Namespace ESRI.ArcGIS.Geodatabase
             Next
             Return p
         End Function
-
-        Public ReadOnly Property Name As String Implements IDataset.Name
-            Get
-                Return IO.Path.GetFileName(PathName)
-            End Get
-        End Property
-
-        Private ReadOnly Property Workspace As IWorkspace Implements IDataset.Workspace
-            Get
-                Return Me
-            End Get
-        End Property
-
-        Public ReadOnly Property Type As esriDatasetType Implements IDataset.Type
-            Get
-                Return esriDatasetType.esriDTContainer
-            End Get
-        End Property
-
-        Public Function CanDelete() As Boolean Implements IDataset.CanDelete
-            Return False
-        End Function
-
-        Public Sub Delete() Implements IDataset.Delete
-            Throw New InvalidOperationException("A workspace cannot be deleted here: " & PathName)
-        End Sub
 
         ''' <summary>The geometry field of a field list (Nothing when there is none).</summary>
         Protected Shared Function GeometryField(fields As IFields) As IField

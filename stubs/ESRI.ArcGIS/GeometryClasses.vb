@@ -11,7 +11,7 @@ Namespace ESRI.ArcGIS.Geometry
     ''' stand-in geometry (an envelope as its rectangle).
     ''' </summary>
     Public MustInherit Class GeometryBase
-        Implements IGeometry5, IArea, ITopologicalOperator, IProximityOperator, IRelationalOperator
+        Implements IGeometry5, IArea, ITopologicalOperator, IProximityOperator
 
         Public Shared ReadOnly Factory As New NG.GeometryFactory()
         Protected _nts As NG.Geometry
@@ -163,10 +163,6 @@ Namespace ESRI.ArcGIS.Geometry
             Return FromNts(Overlay(OtherNts(other), SpatialFunction.Union), SpatialReference)
         End Function
 
-        Public Function Difference(other As IGeometry) As IGeometry Implements ITopologicalOperator.Difference
-            Return FromNts(Overlay(OtherNts(other), SpatialFunction.Difference), SpatialReference)
-        End Function
-
         Private Function Overlay(other As NG.Geometry, op As SpatialFunction) As NG.Geometry
             Dim a As NG.Geometry = If(Nts, Factory.CreatePolygon())
             Dim r As NG.Geometry = OverlayNGRobust.Overlay(a, other, op)
@@ -221,18 +217,6 @@ Namespace ESRI.ArcGIS.Geometry
 
         Public Function ReturnDistance(other As IGeometry) As Double Implements IProximityOperator.ReturnDistance
             Return Nts.Distance(OtherNts(other))
-        End Function
-
-        Public Function Contains(other As IGeometry) As Boolean Implements IRelationalOperator.Contains
-            Return Not IsEmpty AndAlso Nts.Contains(OtherNts(other))
-        End Function
-
-        Public Function Disjoint(other As IGeometry) As Boolean Implements IRelationalOperator.Disjoint
-            Return IsEmpty OrElse Nts.Disjoint(OtherNts(other))
-        End Function
-
-        Public Function Intersects(other As IGeometry) As Boolean
-            Return Not Disjoint(other)
         End Function
 
         ''' <summary>A deep copy carrying the same spatial reference object.</summary>
@@ -322,27 +306,17 @@ Namespace ESRI.ArcGIS.Geometry
             End Get
         End Property
 
-        Public Property X As Double Implements IPoint.X
+        Public ReadOnly Property X As Double Implements IPoint.X
             Get
                 Return If(IsEmpty, Double.NaN, DirectCast(Nts, NG.Point).X)
             End Get
-            Set(value As Double)
-                PutCoords(value, If(IsEmpty, 0.0, Y))
-            End Set
         End Property
 
-        Public Property Y As Double Implements IPoint.Y
+        Public ReadOnly Property Y As Double Implements IPoint.Y
             Get
                 Return If(IsEmpty, Double.NaN, DirectCast(Nts, NG.Point).Y)
             End Get
-            Set(value As Double)
-                PutCoords(If(IsEmpty, 0.0, X), value)
-            End Set
         End Property
-
-        Public Sub PutCoords(x As Double, y As Double) Implements IPoint.PutCoords
-            Nts = Factory.CreatePoint(New NG.Coordinate(x, y))
-        End Sub
     End Class
 
     Public Class Multipoint

@@ -19,7 +19,6 @@ Namespace ESRI.ArcGIS.Geometry
     End Enum
 
     Public Enum esriSRGeoCSType
-        esriSRGeoCS_WGS1984 = 4326
         esriSRGeoCS_NAD1983 = 4269
     End Enum
 
@@ -29,7 +28,6 @@ Namespace ESRI.ArcGIS.Geometry
 
     Public Interface ILinearUnit
         ReadOnly Property Name As String
-        ReadOnly Property MetersPerUnit As Double
     End Interface
 
     Public Interface IAngularUnit
@@ -74,9 +72,8 @@ Namespace ESRI.ArcGIS.Geometry
 
     Public Interface IPoint
         Inherits IGeometry
-        Property X As Double
-        Property Y As Double
-        Sub PutCoords(x As Double, y As Double)
+        ReadOnly Property X As Double
+        ReadOnly Property Y As Double
     End Interface
 
     Public Interface IEnvelope
@@ -117,13 +114,7 @@ Namespace ESRI.ArcGIS.Geometry
         ReadOnly Property Boundary As IGeometry
         Function Intersect(other As IGeometry, resultDimension As esriGeometryDimension) As IGeometry
         Function Union(other As IGeometry) As IGeometry
-        Function Difference(other As IGeometry) As IGeometry
         Sub Simplify()
-    End Interface
-
-        Public Interface IRelationalOperator
-        Function Contains(other As IGeometry) As Boolean
-        Function Disjoint(other As IGeometry) As Boolean
     End Interface
 
 End Namespace

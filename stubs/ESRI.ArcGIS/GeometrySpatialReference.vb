@@ -92,7 +92,7 @@ Namespace ESRI.ArcGIS.Geometry
         Public ReadOnly Property CoordinateUnit As ILinearUnit Implements IProjectedCoordinateSystem.CoordinateUnit
             Get
                 Dim u = DirectCast(CoordinateSystem, PCS.ProjectedCoordinateSystem).LinearUnit
-                Return New LinearUnit(u.Name, u.MetersPerUnit)
+                Return New LinearUnit(u.Name)
             End Get
         End Property
     End Class
@@ -135,15 +135,13 @@ Namespace ESRI.ArcGIS.Geometry
 
     Public Class LinearUnit
         Implements ILinearUnit
-        Public Sub New(name As String, metersPerUnit As Double)
+        Public Sub New(name As String)
             Select Case If(name, "").ToLowerInvariant()
                 Case "metre", "meter", "metres", "meters" : name = "Meter"
             End Select
             Me.Name = name
-            Me.MetersPerUnit = metersPerUnit
         End Sub
         Public ReadOnly Property Name As String Implements ILinearUnit.Name
-        Public ReadOnly Property MetersPerUnit As Double Implements ILinearUnit.MetersPerUnit
     End Class
 
     Public Class AngularUnit
@@ -161,7 +159,6 @@ Namespace ESRI.ArcGIS.Geometry
         Public Function CreateGeographicCoordinateSystem(gcsType As Integer) As IGeographicCoordinateSystem
             Select Case gcsType
                 Case esriSRGeoCSType.esriSRGeoCS_NAD1983 : Return DirectCast(SpatialReferenceBase.FromWkt(NAD1983Wkt), IGeographicCoordinateSystem)
-                Case esriSRGeoCSType.esriSRGeoCS_WGS1984 : Return DirectCast(SpatialReferenceBase.FromWkt(WGS1984Wkt), IGeographicCoordinateSystem)
                 Case Else : Throw New ArgumentException("Unsupported geographic coordinate system " & gcsType)
             End Select
         End Function

@@ -446,46 +446,35 @@ Namespace ESRI.ArcGIS.Geoprocessing
         End Class
 
         ''' <summary>
-        ''' Union(in_features, out_feature_class [, join_attributes [, cluster_tolerance [, gaps]]]):
+        ''' Union(in_features, out_feature_class [, join_attributes [, cluster_tolerance]]):
         ''' in_features is a multivalue ("'a';'b'") of polygon classes or layers. Every piece of the overlay
         ''' gets the attributes of the input polygons covering it (blank where an input has none): the
         ''' fields of each input in turn, a name already taken getting "_1" (then "_2" …). ALL and NO_FID
-        ''' give those attributes; ONLY_FID gives FID_&lt;input&gt; fields (-1 where none) instead.
-        ''' NO_GAPS adds the areas enclosed by the inputs but covered by none as blank features.
+        ''' give those attributes.
         ''' </summary>
         Private Function Union() As Object
             Dim inValue = Required(0, "Input Features")
             Dim values As New List(Of Object)
             If TypeOf inValue Is String Then
                 values.AddRange(SplitMulti(CStr(inValue)))
-            ElseIf TypeOf inValue Is IEnumerable AndAlso Not TypeOf inValue Is ILayer Then
-                For Each v In CType(inValue, IEnumerable)
-                    values.Add(v)
-                Next
             Else
                 values.Add(inValue)
             End If
             If values.Count < 2 Then Throw New GPToolException("Input Features: at least two inputs are needed.")
             Dim inputs = values.Select(Function(v) Features(v, "Input Features")).ToList()
             Dim output = OutputPath(Arg(1), "Output Feature Class")
-            Dim join As String = Keyword(2, "Join Attributes", "ALL", "ALL", "NO_FID", "ONLY_FID")
+            Keyword(2, "Join Attributes", "ALL", "ALL", "NO_FID")
             Number(3, "XY Tolerance")
-            Dim gaps As String = Keyword(4, "Gaps Allowed", "GAPS", "GAPS", "NO_GAPS")
             For Each inp In inputs
                 If inp.FeatureClass.ShapeType <> esriGeometryType.esriGeometryPolygon Then Throw New GPToolException("Input Features: " & inp.Name & " is not a polygon feature class.")
             Next
             Dim sr As ISpatialReference = inputs(0).SpatialReference
 
-            ' The output fields: per input, (input index, source field index or -1 for its FID).
+            ' The output fields: per input, (input index, source field index).
             Dim defs As New List(Of IField)
             Dim sources As New List(Of Tuple(Of Integer, Integer))
             Dim taken As New HashSet(Of String)(StringComparer.OrdinalIgnoreCase) From {"FID", "OBJECTID", "Shape", "Shape_Length", "Shape_Area"}
             For k As Integer = 0 To inputs.Count - 1
-                If join = "ONLY_FID" Then
-                    defs.Add(New Field With {.Name = UniqueName("FID_" & inputs(k).Name, taken), .Type = esriFieldType.esriFieldTypeInteger, .Length = 10})
-                    sources.Add(Tuple.Create(k, -1))
-                    Continue For
-                End If
                 For Each i In inputs(k).AttributeFields(False)
                     Dim c As Field = Field.CopyOf(inputs(k).FeatureClass.Fields.Field(i))
                     Dim newName As String = UniqueName(c.Name, taken)
@@ -518,28 +507,13 @@ Namespace ESRI.ArcGIS.Geoprocessing
                     pieces = OverlayPieces(pieces, shapes, rows, k, inputs.Count)
                 End If
             Next
-            If gaps = "NO_GAPS" AndAlso pieces.Count > 0 Then
-                Dim all = OverlayNGRobust.Union(pieces.Select(Function(p) p.Geometry).ToList())
-                For pi As Integer = 0 To all.NumGeometries - 1
-                    Dim poly = TryCast(all.GetGeometryN(pi), NG.Polygon)
-                    If poly Is Nothing Then Continue For
-                    For Each hole In poly.Holes
-                        Dim rs(inputs.Count - 1) As DataRow
-                        pieces.Add(New Piece With {.Geometry = GeometryBase.Factory.CreatePolygon(hole.Coordinates), .Rows = rs})
-                    Next
-                Next
-            End If
 
             Dim o = CreateOutput(output, esriGeometryType.esriGeometryPolygon, sr, defs)
             For Each p In pieces
                 Dim vals(defs.Count - 1) As Object
                 For d As Integer = 0 To defs.Count - 1
                     Dim r As DataRow = p.Rows(sources(d).Item1)
-                    If sources(d).Item2 < 0 Then
-                        vals(d) = If(r Is Nothing, -1, CInt(r(inputs(sources(d).Item1).FeatureClass.OidIndex)))
-                    ElseIf r IsNot Nothing Then
-                        vals(d) = r(sources(d).Item2)
-                    End If
+                    If r IsNot Nothing Then vals(d) = r(sources(d).Item2)
                 Next
                 o.Write(p.Geometry, vals)
             Next
@@ -598,10 +572,10 @@ Namespace ESRI.ArcGIS.Geoprocessing
 
 #Region "Dissolve"
         ''' <summary>
-        ''' Dissolve(in_features, out_feature_class [, dissolve_field [, statistics_fields [, multi_part [, unsplit_lines]]]]):
-        ''' dissolve fields "A;B"; statistics "F1 MAX;F2 MIN" (SUM, MEAN, MIN, MAX, RANGE, STD, COUNT, FIRST,
-        ''' LAST) give fields named STAT_F1 …; MULTI_PART (the default) gives one feature per value
-        ''' combination, SINGLE_PART one per contiguous part (its statistics from the features in it).
+        ''' Dissolve(in_features, out_feature_class [, dissolve_field [, statistics_fields [, multi_part]]]):
+        ''' dissolve fields "A;B"; statistics "F1 MAX;F2 MAX" (MAX only) give fields named MAX_F1 …;
+        ''' MULTI_PART (the default) gives one feature per value combination, SINGLE_PART one per
+        ''' contiguous part (its statistics from the features in it).
         ''' </summary>
         Private Function Dissolve() As Object
             Dim input = Features(Required(0, "Input Features"), "Input Features")
@@ -618,7 +592,7 @@ Namespace ESRI.ArcGIS.Geoprocessing
                     groupFields.Add(i)
                 Next
             End If
-            Dim stats As New List(Of Tuple(Of Integer, String))
+            Dim stats As New List(Of Integer)
             Dim statText As String = Text(3, "Statistics Field(s)")
             If statText IsNot Nothing Then
                 For Each item In SplitMulti(statText)
@@ -626,33 +600,21 @@ Namespace ESRI.ArcGIS.Geoprocessing
                     If parts.Length <> 2 Then Throw New GPToolException("Statistics Field(s): """ & item & """ is not ""field STATISTIC"".")
                     Dim i As Integer = fc.FindField(parts(0))
                     If i < 0 Then Throw New GPToolException("Statistics Field(s): the field " & parts(0) & " does not exist in " & input.Name & ".")
-                    Dim st As String = parts(1).ToUpperInvariant()
-                    Dim isText As Boolean = fc.Fields.Field(i).Type = esriFieldType.esriFieldTypeString
-                    If Not {"SUM", "MEAN", "MIN", "MAX", "RANGE", "STD", "COUNT", "FIRST", "LAST"}.Contains(st) Then Throw New GPToolException("Statistics Field(s): unknown statistic " & parts(1) & ".")
-                    If isText AndAlso {"SUM", "MEAN", "RANGE", "STD"}.Contains(st) Then Throw New GPToolException("Statistics Field(s): " & st & " needs a numeric field, and " & parts(0) & " is text.")
-                    stats.Add(Tuple.Create(i, st))
+                    If parts(1).ToUpperInvariant() <> "MAX" Then Throw New GPToolException("Statistics Field(s): the statistic " & parts(1) & " is not supported by this geoprocessor.")
+                    stats.Add(i)
                 Next
             End If
             Dim singlePart As Boolean = Keyword(4, "Create multipart features", "MULTI_PART", "MULTI_PART", "SINGLE_PART") = "SINGLE_PART"
-            Keyword(5, "Unsplit lines", "DISSOLVE_LINES", "DISSOLVE_LINES", "UNSPLIT_LINES")
 
             Dim defs As New List(Of IField)
             For Each i In groupFields
                 defs.Add(Field.CopyOf(fc.Fields.Field(i)))
             Next
             For Each s In stats
-                Dim src = fc.Fields.Field(s.Item1)
-                Dim nm As String = s.Item2 & "_" & src.Name
-                Select Case s.Item2
-                    Case "MIN", "MAX", "FIRST", "LAST"
-                        Dim c As Field = Field.CopyOf(src)
-                        c.Name = nm : c.AliasName = nm
-                        defs.Add(c)
-                    Case "COUNT"
-                        defs.Add(New Field With {.Name = nm, .Type = esriFieldType.esriFieldTypeInteger, .Length = 10})
-                    Case Else
-                        defs.Add(New Field With {.Name = nm, .Type = esriFieldType.esriFieldTypeDouble, .Precision = 19, .Scale = 11})
-                End Select
+                Dim c As Field = Field.CopyOf(fc.Fields.Field(s))
+                Dim nm As String = "MAX_" & c.Name
+                c.Name = nm : c.AliasName = nm
+                defs.Add(c)
             Next
 
             ' Groups of rows with equal dissolve values, in value order.
@@ -677,15 +639,9 @@ Namespace ESRI.ArcGIS.Geoprocessing
                 Dim dissolved As NG.Geometry = OverlayNGRobust.Union(shapes)
                 Dim parts As New List(Of NG.Geometry)
                 If singlePart Then
-                    If dissolved.Dimension = NG.Dimension.Curve Then
-                        Dim merger As New NetTopologySuite.Operation.Linemerge.LineMerger()
-                        merger.Add(dissolved)
-                        parts.AddRange(merger.GetMergedLineStrings())
-                    Else
-                        For pi As Integer = 0 To dissolved.NumGeometries - 1
-                            parts.Add(dissolved.GetGeometryN(pi))
-                        Next
-                    End If
+                    For pi As Integer = 0 To dissolved.NumGeometries - 1
+                        parts.Add(dissolved.GetGeometryN(pi))
+                    Next
                 Else
                     parts.Add(dissolved)
                 End If
@@ -707,7 +663,7 @@ Namespace ESRI.ArcGIS.Geoprocessing
                     End If
                     Dim vals As New List(Of Object)(keys(key))
                     For Each s In stats
-                        vals.Add(Statistic(members, s.Item1, s.Item2))
+                        vals.Add(Maximum(members, s))
                     Next
                     o.Write(part, vals.ToArray())
                 Next
@@ -715,27 +671,12 @@ Namespace ESRI.ArcGIS.Geoprocessing
             Return Finish(o, output)
         End Function
 
-        Private Shared Function Statistic(rows As List(Of DataRow), field As Integer, stat As String) As Object
-            If stat = "FIRST" Then Return If(rows.Count = 0, Nothing, rows(0)(field))
-            If stat = "LAST" Then Return If(rows.Count = 0, Nothing, rows(rows.Count - 1)(field))
+        ''' <summary>The largest non-null value of a field over the rows (text by ordinal order), Nothing when there is none.</summary>
+        Private Shared Function Maximum(rows As List(Of DataRow), field As Integer) As Object
             Dim values = rows.Select(Function(r) r(field)).Where(Function(v) Not TypeOf v Is DBNull).ToList()
-            If stat = "COUNT" Then Return values.Count
             If values.Count = 0 Then Return Nothing
-            If TypeOf values(0) Is String Then
-                Dim sorted = values.Select(Function(v) CStr(v)).OrderBy(Function(v) v, StringComparer.Ordinal).ToList()
-                Return If(stat = "MIN", sorted.First(), sorted.Last())
-            End If
-            Dim nums = values.Select(Function(v) Convert.ToDouble(v, Inv)).ToList()
-            Select Case stat
-                Case "SUM" : Return nums.Sum()
-                Case "MEAN" : Return nums.Average()
-                Case "MIN" : Return nums.Min()
-                Case "MAX" : Return nums.Max()
-                Case "RANGE" : Return nums.Max() - nums.Min()
-                Case Else
-                    Dim mean As Double = nums.Average()
-                    Return Math.Sqrt(nums.Sum(Function(x) (x - mean) * (x - mean)) / nums.Count)
-            End Select
+            If TypeOf values(0) Is String Then Return values.Select(Function(v) CStr(v)).OrderBy(Function(v) v, StringComparer.Ordinal).Last()
+            Return values.Select(Function(v) Convert.ToDouble(v, Inv)).Max()
         End Function
 
         ''' <summary>Orders value lists: nulls first, numbers by value, text by ordinal order.</summary>
@@ -793,32 +734,17 @@ Namespace ESRI.ArcGIS.Geoprocessing
 
 #Region "BuildRasterAttributeTable"
         ''' <summary>
-        ''' BuildRasterAttributeTable(in_raster [, overwrite]): in_raster is a raster layer (object or map
-        ''' layer name), a GridRaster or the path of an .asc grid; writes its Value/Count table
-        ''' (name.vat.dbf). An existing table is kept unless overwrite is "OVERWRITE".
+        ''' BuildRasterAttributeTable(in_raster [, overwrite]): in_raster is a raster layer object or a
+        ''' GridRaster; writes its Value/Count table (name.vat.dbf). An existing table is kept unless
+        ''' overwrite is "OVERWRITE".
         ''' </summary>
         Private Function BuildRasterAttributeTable() As Object
             Dim value As Object = Required(0, "Input Raster")
             Dim overwrite As Boolean = Keyword(1, "Overwrite", "NONE", "NONE", "OVERWRITE") = "OVERWRITE"
-            If TypeOf value Is String Then
-                Dim s As String = Unquote(CStr(value))
-                Dim layer As ILayer = FindMapLayer(s)
-                If layer IsNot Nothing Then
-                    value = layer
-                ElseIf IO.File.Exists(s.Replace("\"c, IO.Path.DirectorySeparatorChar)) AndAlso s.EndsWith(".asc", StringComparison.OrdinalIgnoreCase) Then
-                    value = GridRaster.Load(s)
-                Else
-                    Throw New GPToolException("Input Raster: Dataset " & s & " does not exist or is not supported.")
-                End If
-            End If
             Dim grid As GridRaster = TryCast(value, GridRaster)
             If TypeOf value Is IRasterLayer Then
                 Dim rl = CType(value, IRasterLayer)
-                Try
-                    grid = TryCast(rl.Raster, GridRaster)
-                Catch ex As NotImplementedException
-                    grid = Nothing
-                End Try
+                grid = TryCast(rl.Raster, GridRaster)
                 If grid Is Nothing Then
                     If rl.FilePath Is Nothing OrElse Not IO.File.Exists(rl.FilePath.Replace("\"c, IO.Path.DirectorySeparatorChar)) Then Throw New GPToolException("Input Raster: the data of the layer " & rl.Name & " does not exist.")
                     grid = GridRaster.Load(rl.FilePath)

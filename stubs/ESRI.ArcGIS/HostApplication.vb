@@ -39,9 +39,6 @@ Namespace ESRI.ArcGIS.Framework
             End Get
         End Property
 
-        ''' <summary>The main window; its handle is hWnd (0 while there is none).</summary>
-        Public Property MainWindow As IWin32Window
-
         Public ReadOnly Property Document As IDocument Implements IApplication.Document
             Get
                 Return MxDocument
@@ -53,14 +50,6 @@ Namespace ESRI.ArcGIS.Framework
                 Return HostStatusBar
             End Get
         End Property
-
-        Public ReadOnly Property hWnd As Integer Implements IApplication.hWnd
-            Get
-                Return If(MainWindow Is Nothing, 0, MainWindow.Handle.ToInt32())
-            End Get
-        End Property
-
-        Public Property Caption As String = "ArcMap" Implements IApplication.Caption
 
         ''' <summary>Only the ArcToolbox extension ("esriGeoprocessingUI.ArcToolboxExtension") is found.</summary>
         Public Function FindExtensionByCLSID(ByVal extensionCLSID As UID) As IExtension Implements IApplication.FindExtensionByCLSID
@@ -110,21 +99,6 @@ Namespace ESRI.ArcGIS.Framework
             End Get
         End Property
 
-        Public ReadOnly Property hWnd As Integer Implements IApplication.hWnd
-            Get
-                Return HostApplication.Current.hWnd
-            End Get
-        End Property
-
-        Public Property Caption As String Implements IApplication.Caption
-            Get
-                Return HostApplication.Current.Caption
-            End Get
-            Set(value As String)
-                HostApplication.Current.Caption = value
-            End Set
-        End Property
-
         Public Function FindExtensionByCLSID(ByVal extensionCLSID As UID) As IExtension Implements IApplication.FindExtensionByCLSID
             Return HostApplication.Current.FindExtensionByCLSID(extensionCLSID)
         End Function
@@ -156,11 +130,8 @@ Namespace ESRI.ArcGIS.ArcMapUI
             End Get
         End Property
 
-        ''' <summary>Raised by UpdateContents, for the host window's table of contents.</summary>
-        Public Event ContentsUpdated As EventHandler
-
+        ''' <summary>The host window's layer list follows the map's ContentsChanged, so there is nothing to update.</summary>
         Public Sub UpdateContents() Implements IMxDocument.UpdateContents
-            RaiseEvent ContentsUpdated(Me, EventArgs.Empty)
         End Sub
     End Class
 

@@ -7,8 +7,8 @@ Namespace ESRI.ArcGIS.Carto
 
     ''' <summary>
     ''' ArcMap's focus map and its data view. Layers are kept top first: AddLayer puts a layer at
-    ''' index 0. Changes raise the IActiveViewEvents events. Nothing is drawn, so Refresh and
-    ''' PartialRefresh have nothing to redraw.
+    ''' index 0. Changes raise the IActiveViewEvents events. Nothing is drawn, so Refresh has
+    ''' nothing to redraw.
     ''' </summary>
     Public Class HostMap
         Implements IMap, IActiveView, IActiveViewEvents_Event
@@ -103,7 +103,6 @@ Namespace ESRI.ArcGIS.Carto
 
         Private Shared Sub SetMap(ByVal layer As ILayer, ByVal map As HostMap)
             If TypeOf layer Is FeatureLayer Then CType(layer, FeatureLayer).Map = map
-            If TypeOf layer Is RasterLayerClass Then CType(layer, RasterLayerClass).Map = map
         End Sub
 
         ''' <summary>
@@ -145,11 +144,7 @@ Namespace ESRI.ArcGIS.Carto
 
         ''' <summary>No map is drawn by this host, so there is nothing to redraw.</summary>
         Public Sub Refresh() Implements IActiveView.Refresh
-            RaiseEvent Refreshed(Me, EventArgs.Empty)
         End Sub
-
-        ''' <summary>Raised by Refresh, for a host window that shows the map's contents.</summary>
-        Public Event Refreshed As EventHandler
     End Class
 
     Friend Class EnumLayer

@@ -6,12 +6,7 @@ Namespace ESRI.ArcGIS.esriSystem
     End Enum
 
     Public Enum esriUnits
-        esriUnknownUnits = 0
-        esriInches = 1
-        esriFeet = 3
-        esriMiles = 5
         esriMeters = 9
-        esriKilometers = 10
         esriDecimalDegrees = 11
     End Enum
 
@@ -148,16 +143,14 @@ Namespace ESRI.ArcGIS.esriSystem
     ''' <summary>No ArcGIS extension is licensed here: every extension is refused (FindExtension gives Nothing).</summary>
     Public Class ExtensionManager
         Implements IExtensionManager, IExtensionManagerAdmin
-        Private ReadOnly _added As New List(Of Object)
         Public Sub AddExtension(clsid As UID, initializationData As Object) Implements IExtensionManagerAdmin.AddExtension
-            _added.Add(If(clsid Is Nothing, Nothing, clsid.Value))
         End Sub
         Public Function FindExtension(nameOrId As Object) As IExtension Implements IExtensionManager.FindExtension
             Return Nothing
         End Function
     End Class
 
-    ''' <summary>Length units through meters; a decimal degree is taken on a sphere of the authalic radius 6371007.181 m.</summary>
+    ''' <summary>Meters and decimal degrees; a decimal degree is taken on a sphere of the authalic radius 6371007.181 m.</summary>
     Public Class UnitConverterClass
         Implements IUnitConverter
         Public Function ConvertUnits(value As Double, inUnits As esriUnits, outUnits As esriUnits) As Double Implements IUnitConverter.ConvertUnits
@@ -166,10 +159,6 @@ Namespace ESRI.ArcGIS.esriSystem
         Private Shared Function MetersPer(u As esriUnits) As Double
             Select Case u
                 Case esriUnits.esriMeters : Return 1.0
-                Case esriUnits.esriKilometers : Return 1000.0
-                Case esriUnits.esriFeet : Return 0.3048
-                Case esriUnits.esriInches : Return 0.0254
-                Case esriUnits.esriMiles : Return 1609.344
                 Case esriUnits.esriDecimalDegrees : Return Math.PI * 6371007.181 / 180.0
                 Case Else : Throw New ArgumentException("Unsupported unit " & u.ToString())
             End Select

@@ -139,7 +139,7 @@ Public Class RasterTests
             Assert.Equal(CDbl(p("Area_Size")) / 10000, CDbl(p("Area_Hect")), 6)
             Assert.Equal(CDbl(p("Area_Size")) / 4046.8564224, CDbl(p("Area_Acre")), 6)
         Next
-        Assert.Equal({"habitat"}, New ESRI.ArcGIS.DataSourcesGDB.FileGDBWorkspace(_gdb).FeatureClassNames())
+        Assert.Equal({"habitat.features.xml"}, Directory.GetFiles(_gdb, "*.features.xml").Select(Function(f) Path.GetFileName(f)))
     End Sub
 
     <Fact>
