@@ -11,5 +11,6 @@ for try in 1 2 3; do
   # Xvfb now and then fails to give a display; the run is then repeated.
   grep -q "Could not open display" "$log" || break
 done
-awk -F'[:,] *' '/Total: [0-9]/{t+=$2; f+=$4+$6} END{printf "%d passed, %d failed\n", t-f, f}' "$log"
+# Skipped tests count as neither passed nor failed.
+awk -F'[:,] *' '/Total: [0-9]/{t+=$2; f+=$4+$6; s+=$8} END{printf "%d passed, %d failed\n", t-f-s, f}' "$log"
 exit $status

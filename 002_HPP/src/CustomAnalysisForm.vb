@@ -78,21 +78,8 @@ Public Class CustomAnalysisForm
         If Not _settingAlias Then _aliasAuto = txtFieldAlias.Text.Trim.Length = 0 OrElse txtFieldAlias.Text = "HPP_" & txtFieldName.Text.Trim
     End Sub
 
-    ''' <summary>
-    ''' Suffix of the second field the analysis type adds beside the named field (HabitatAnalysis).
-    ''' </summary>
-    Private Function fieldSuffix() As String
-        Select Case cboAnalysisType.Text
-            Case "Distance To" : Return "_OID"
-            Case "Presence/Absence" : Return "_01"
-            Case "Polygon Overlay" : Return "_Pct"
-            Case Else : Return ""
-        End Select
-    End Function
-
     Private Sub btnOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOK.Click
         Dim name As String = txtFieldName.Text.Trim
-        Dim suffix As String = fieldSuffix()
         Dim problem As String = Nothing
         If cboAnalysisType.SelectedIndex < 0 Then
             problem = "Please select an analysis type."
@@ -102,11 +89,6 @@ Public Class CustomAnalysisForm
             problem = "Please enter a field name."
         ElseIf Not System.Text.RegularExpressions.Regex.IsMatch(name, "^[a-zA-Z][a-zA-Z0-9_]*$") Then
             problem = "Field name should: " & vbNewLine & "    - start with a letter, and " & vbNewLine & "    - consist of letters, digits, and underscores."
-        ElseIf name.Length + suffix.Length > MaxFieldNameLength Then
-            problem = "Field name should have up to " & (MaxFieldNameLength - suffix.Length) & " characters for this analysis type."
-        ElseIf HabitatAnalysis.isDefaultHabitatField(name) OrElse HabitatAnalysis.isCoreAnalysisField(name) _
-            OrElse (suffix.Length > 0 AndAlso (HabitatAnalysis.isDefaultHabitatField(name & suffix) OrElse HabitatAnalysis.isCoreAnalysisField(name & suffix))) Then
-            problem = "Field name """ & name & """ is used by the habitat layer or its landscape analyses. Please pick another name."
         End If
         If problem IsNot Nothing Then
             MsgBox(problem, MsgBoxStyle.Exclamation, Me.Text)
@@ -124,7 +106,4 @@ Public Class CustomAnalysisForm
         _settingAlias = False
         Me.DialogResult = System.Windows.Forms.DialogResult.OK
     End Sub
-
-    ' A file geodatabase field name holds up to 64 characters.
-    Private Const MaxFieldNameLength As Integer = 64
 End Class

@@ -85,7 +85,7 @@ Public Class HabitatAnalysisWizard
                 End If
 
                 ' Stored as text, and shown as-is in the Date column of the settings list.
-                .dateCreated = Format(Date.Now, "yyyy-MM-dd hh:mm")
+                .dateCreated = Format(Date.Now, "yyyy-MM-dd HH:mm")
 
             End With
 

@@ -103,9 +103,6 @@ Public Class PatchSave
             'do a check for null input for KML File
             ErrorProvider.SetError(txtKmlFile, "Please specify the path/name for the generated KML file.")
             Return False
-        ElseIf chkGenerateReport.Checked AndAlso txtReportFile.Text.Trim.Length = 0 Then
-            ErrorProvider.SetError(txtReportFile, "Please specify the path/name for the generated report file.")
-            Return False
         End If
         Return True
     End Function

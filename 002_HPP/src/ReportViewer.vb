@@ -54,7 +54,7 @@ Public Class ReportViewer
             g.Clear(Color.White)
             g.SmoothingMode = Drawing2D.SmoothingMode.AntiAlias
             g.TextRenderingHint = Drawing.Text.TextRenderingHint.AntiAliasGridFit
-            page.Draw(g, dpi)
+            page.Draw(g, New RectangleF(0, 0, bmp.Width, bmp.Height))
             g.DrawRectangle(Pens.Gray, 0, 0, bmp.Width - 1, bmp.Height - 1)
         End Using
         Return bmp

@@ -23,8 +23,6 @@ Partial Class SimpleClassification
         Me.lstLandClasses = New System.Windows.Forms.CheckedListBox()
         Me.Label1 = New System.Windows.Forms.Label()
         Me.Label2 = New System.Windows.Forms.Label()
-        Me.btnSelectAll = New System.Windows.Forms.Button()
-        Me.btnClearAll = New System.Windows.Forms.Button()
         Me.ToolTip1 = New System.Windows.Forms.ToolTip(Me.components)
         Me.SuspendLayout()
         '
@@ -57,32 +55,10 @@ Partial Class SimpleClassification
         Me.lstLandClasses.Size = New System.Drawing.Size(330, 163)
         Me.lstLandClasses.TabIndex = 2
         '
-        'btnSelectAll
-        '
-        Me.btnSelectAll.Location = New System.Drawing.Point(353, 41)
-        Me.btnSelectAll.Name = "btnSelectAll"
-        Me.btnSelectAll.Size = New System.Drawing.Size(75, 23)
-        Me.btnSelectAll.TabIndex = 3
-        Me.btnSelectAll.Text = "Select All"
-        Me.ToolTip1.SetToolTip(Me.btnSelectAll, "Check every land cover class")
-        Me.btnSelectAll.UseVisualStyleBackColor = True
-        '
-        'btnClearAll
-        '
-        Me.btnClearAll.Location = New System.Drawing.Point(353, 70)
-        Me.btnClearAll.Name = "btnClearAll"
-        Me.btnClearAll.Size = New System.Drawing.Size(75, 23)
-        Me.btnClearAll.TabIndex = 4
-        Me.btnClearAll.Text = "Clear All"
-        Me.ToolTip1.SetToolTip(Me.btnClearAll, "Uncheck every land cover class")
-        Me.btnClearAll.UseVisualStyleBackColor = True
-        '
         'SimpleClassification
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
-        Me.Controls.Add(Me.btnClearAll)
-        Me.Controls.Add(Me.btnSelectAll)
         Me.Controls.Add(Me.lstLandClasses)
         Me.Controls.Add(Me.Label2)
         Me.Controls.Add(Me.Label1)
@@ -95,7 +71,5 @@ Partial Class SimpleClassification
     Friend WithEvents lstLandClasses As System.Windows.Forms.CheckedListBox
     Friend WithEvents Label1 As System.Windows.Forms.Label
     Friend WithEvents Label2 As System.Windows.Forms.Label
-    Friend WithEvents btnSelectAll As System.Windows.Forms.Button
-    Friend WithEvents btnClearAll As System.Windows.Forms.Button
     Friend WithEvents ToolTip1 As System.Windows.Forms.ToolTip
 End Class

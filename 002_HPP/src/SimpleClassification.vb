@@ -1,19 +1,5 @@
 Public Class SimpleClassification
 
-    Private Sub btnSelectAll_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSelectAll.Click
-        setAllChecked(True)
-    End Sub
-
-    Private Sub btnClearAll_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnClearAll.Click
-        setAllChecked(False)
-    End Sub
-
-    Private Sub setAllChecked(ByVal isChecked As Boolean)
-        For i As Integer = 0 To lstLandClasses.Items.Count - 1
-            lstLandClasses.SetItemChecked(i, isChecked)
-        Next
-    End Sub
-
     Private Sub lstLandClasses_MouseMove(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles lstLandClasses.MouseMove
         Dim idx As Integer = lstLandClasses.IndexFromPoint(e.X, e.Y)
         ' Long class texts may not fit the list width, so they are shown in a tooltip.

@@ -28,8 +28,12 @@ Namespace DataDynamics.ActiveReports.Document
         ''' <summary>Paper height in inches.</summary>
         Public ReadOnly Property Height As Single
 
-        ''' <summary>Draws the page's items at dpi pixels per inch, placed as the PDF export places them.</summary>
-        Public Sub Draw(g As Graphics, dpi As Single)
+        ''' <summary>Draws the page's items into bounds, scaled from the page size, placed as the PDF export places them.</summary>
+        Public Sub Draw(g As Graphics, bounds As RectangleF)
+            Dim dpi As Single = bounds.Width / Width
+            Dim pageState As Drawing2D.GraphicsState = g.Save()
+            g.TranslateTransform(bounds.X, bounds.Y)
+            g.ScaleTransform(1, bounds.Height / Height / dpi)
             For Each it As PageItem In Items
                 Dim x As Single = it.X * dpi, y As Single = it.Y * dpi, w As Single = it.W * dpi, h As Single = it.H * dpi
                 Select Case it.Kind
@@ -48,6 +52,7 @@ Namespace DataDynamics.ActiveReports.Document
                         End Using
                 End Select
             Next
+            g.Restore(pageState)
         End Sub
 
         ''' <summary>One line of text with its baseline 0.9 of the font size below its top, narrowed to the width W the layout measured when the screen font is wider.</summary>

@@ -115,7 +115,7 @@ Namespace ESRI.ArcGIS.Geodatabase
     ''' <summary>
     ''' Statistics over one field of the rows of a cursor. The cursor is read once, when a result is
     ''' first asked for; the rows are kept, so Field may change afterwards. Nulls are ignored.
-    ''' StandardDeviation is the population standard deviation.
+    ''' StandardDeviation is the sample standard deviation (0 for a single value).
     ''' </summary>
     Public Class DataStatistics
         Implements IDataStatistics
@@ -213,7 +213,7 @@ Namespace ESRI.ArcGIS.Geodatabase
             If Count = 0 Then Return
             Minimum = values.Min() : Maximum = values.Max() : Sum = values.Sum() : Mean = Sum / Count
             Dim m As Double = Mean
-            StandardDeviation = Math.Sqrt(values.Sum(Function(v) (v - m) * (v - m)) / Count)
+            If Count > 1 Then StandardDeviation = Math.Sqrt(values.Sum(Function(v) (v - m) * (v - m)) / (Count - 1))
         End Sub
         Public ReadOnly Property Count As Integer Implements IStatisticsResults.Count
         Public ReadOnly Property Minimum As Double Implements IStatisticsResults.Minimum

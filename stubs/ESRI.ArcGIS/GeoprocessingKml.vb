@@ -9,7 +9,7 @@ Imports NG = NetTopologySuite.Geometries
 Namespace ESRI.ArcGIS.Geoprocessing
 
     ''' <summary>
-    ''' LayerToKML_conversion / LayerToKML_3d (layer, out_kmz_file, layer_output_scale [, …]): the layer
+    ''' LayerToKML_conversion (layer, out_kmz_file, layer_output_scale [, …]): the layer
     ''' (object, map layer name, or a feature class path) is written as KML in longitude/latitude
     ''' (WGS 1984): one Placemark per feature (the layer's definition expression and selection apply),
     ''' named by its OID, its shape as Polygon/LineString/Point (MultiGeometry for several parts), its

@@ -101,13 +101,14 @@ Public Class AnalysisTests
         Click(form, "cmdNext")
     End Sub
 
-    ''' <summary>Output page: the output named in the catalog browser, no report; then Finish. Gives the dialogs shown.</summary>
-    Private Function Finish(ByVal form As Form, ByVal output As String, Optional ByVal addToMap As Boolean = True) As String
+    ''' <summary>Output page: the output named in the catalog browser, the PDF report when report is given; then Finish. Gives the dialogs shown.</summary>
+    Private Function Finish(ByVal form As Form, ByVal output As String, Optional ByVal addToMap As Boolean = True, Optional ByVal report As String = Nothing) As String
         Dim target As String = Path.Combine(_folder, "out.gdb", output)
         ESRI.ArcGIS.CatalogUI.GxDialog.Answer = Function(d) target
         Click(form, "cmdOpenWorkingDirectory")
         ESRI.ArcGIS.CatalogUI.GxDialog.Answer = Nothing
-        Check(form, "chkGenerateReport", False)
+        Check(form, "chkGenerateReport", report IsNot Nothing)
+        Ctl(Of TextBox)(form, "txtReportFile").Text = report
         Check(form, "chkAddToMap", addToMap)
         Return Click(form, "cmdNext")
     End Function
@@ -159,7 +160,19 @@ Public Class AnalysisTests
         Check(form, "chkNearNeigh") : Ctl(Of RadioButton)(form, "optNearEdge").Checked = True
         Click(form, "cmdNext")
         Click(form, "cmdNext")
-        Assert.Equal("", Finish(form, "landscape"))
+        ' The patches were classified with these settings; the report finds them by the patch layer's file.
+        Dim classification As New HabitatClassificationSettings With {.outputPatchFile = HPP.MapUtil.getLayerFileName("patches", _app), .landCoverFile = "landcover.shp",
+            .classificationType = "Multiple Classes", .landCoverClasses = {New HabitatClassificationSettings.LandCoverClass With {.className = "Oak", .classValue = 7, .reclassification = True, .newName = "Forest", .newValue = 1}}}
+        Dim classificationFile As String = Path.Combine(AppUtil.getAppDocumentPath("Patch Settings"), "analysis-test-" & Guid.NewGuid().ToString("N") & ".xml")
+        Using w As New StreamWriter(classificationFile)
+            Call New Xml.Serialization.XmlSerializer(GetType(HabitatClassificationSettings)).Serialize(w, classification)
+        End Using
+        Dim pdf As String = Path.Combine(_folder, "analysis.pdf")
+        Try
+            Assert.Equal("", Finish(form, "landscape", report:=pdf))
+        Finally
+            File.Delete(classificationFile)
+        End Try
         Assert.True(form.IsDisposed)
         Dim r = Rows("landscape", "Perim_Area", "Core_Area", "Proximity", "NNeighbor", "NN_Patch")
         ' Perimeter / area: 400 / 10000 and 200 / 2500. Core: (100 - 2 * 10)^2 m2 = 0.64 ha, 30^2 = 0.09 ha.
@@ -176,6 +189,15 @@ Public Class AnalysisTests
         Assert.Contains("<abstract>Habitat patches with the results of habitat analyses.</abstract>", metadata)
         Assert.Contains("Original Habitat Patch Dataset: " & _folder, metadata)
         Assert.Contains("Proximity: True", metadata)
+        Dim text As String = Reports.PdfText(pdf)
+        For Each expected As String In {"Habitat Analysis Report", "Project Name: landscape", "Habitat Layer: patches (" & _folder & "\patches.shp)",
+                                        "Analysis Distance Units: meters", "Analysis Area Units: hectares", "Land Cover Raster: landcover.shp", "Oak (7) Forest (1)",
+                                        "Core Area - 10 meters buffer", "No custom analysis selected", "Total features: 2 Area: 1.25"}
+            Assert.Contains(expected, text)
+        Next
+        ' Field, count, mean, median, sample standard deviation, minimum, maximum of each class: Forest, then Wetland.
+        Assert.Matches("Forest[\s\S]*Perim_Area 2 0.04 0.04 0 0.04 0.04[\s\S]*Wetland[\s\S]*Core_Area 2 0.37 0.37 0.39 0.09 0.64[\s\S]*Area_Hect 2 0.63 0.63 0.53 0.25 1", text)
+        Assert.Equal({"Page 1 of 3", "Page 2 of 3", "Page 3 of 3"}, Reports.PagedThrough())
     End Sub
 
     <Fact>
@@ -197,7 +219,12 @@ Public Class AnalysisTests
         Assert.Equal({"Count", "Distance To", "Presence/Absence", "Linear Distance Within", "Polygon Overlay"}, list.Items.Cast(Of ListViewItem).Select(Function(i) i.Text).ToArray())
         Assert.Equal({"Distance To", "roads", "False", "RoadDist", "HPP_RoadDist"}, list.Items(1).SubItems.Cast(Of ListViewItem.ListViewSubItem).Select(Function(i) i.Text).ToArray())
         Click(form, "cmdNext")
-        Assert.Equal("", Finish(form, "custom"))
+        Dim pdf As String = Path.Combine(_folder, "custom.pdf")
+        Assert.Equal("", Finish(form, "custom", report:=pdf))
+        Dim text As String = Reports.PdfText(pdf)
+        Assert.Contains("Habitat Layer File Properties - Settings File Not Found", text)
+        Assert.Contains("Name: Presence/Absence nests", text)
+        Assert.Matches("Wetland[\s\S]*HasNest\s+True Count: 1\s+False Count: 1", text)
         Dim r = Rows("custom", "Nests", "RoadDist", "RoadDist_OID", "HasNest", "HasNest_01", "RoadLen", "Pond", "Pond_Pct")
         ' Count: points wholly inside (the one on patch 3's edge is not); presence: any point touching.
         Assert.Equal({2.0, 1.0, 0.0, 0.0}, Column(r, 0))
@@ -304,6 +331,8 @@ Public Class AnalysisTests
         form = Open()
         Dim item As ListViewItem = Ctl(Of ListView)(form, "lstSettingsFiles").Items.Cast(Of ListViewItem).Single(Function(i) i.Text = "selected")
         Assert.Equal("selected.xml", Path.GetFileName(item.SubItems(1).Text))
+        ' The date of the run, on a 24-hour clock.
+        Assert.InRange((Date.Now - Date.ParseExact(item.SubItems(2).Text, "yyyy-MM-dd HH:mm", Globalization.CultureInfo.InvariantCulture)).TotalMinutes, 0, 2)
         Assert.EndsWith("seconds", item.SubItems(3).Text)
         item.Selected = True
         Assert.True(Ctl(Of RadioButton)(form, "optExisting").Checked)
@@ -365,6 +394,11 @@ Public Class AnalysisTests
         Using w As New StreamWriter(saved)
             Call New Xml.Serialization.XmlSerializer(GetType(HabitatAnalysisSettings)).Serialize(w, settings)
         End Using
+        ' Another analysis in the settings folder, listed when the wizard opens.
+        settings.processingTime = "12 seconds"
+        Using w As New StreamWriter(Path.Combine(AppUtil.getAppDocumentPath("Analysis Settings"), "listed-" & Guid.NewGuid().ToString("N") & ".xml"))
+            Call New Xml.Serialization.XmlSerializer(GetType(HabitatAnalysisSettings)).Serialize(w, settings)
+        End Using
         Dim form As Form = Open()
         Dim browse = Function(file As String)
             Using dialogs As New Dialogs()
@@ -384,8 +418,13 @@ Public Class AnalysisTests
         Dim list As ListView = Ctl(Of ListView)(form, "lstSettingsFiles")
         Dim item As ListViewItem = list.SelectedItems.Cast(Of ListViewItem).Single()
         Assert.Equal({"old", saved, "2020-01-01 10:00", "7 seconds"}, item.SubItems.Cast(Of ListViewItem.ListViewSubItem).Select(Function(i) i.Text).ToArray())
-        ' Sorting on the Runtime column reads every row's fourth column.
-        GetType(ListView).GetMethod("OnColumnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(list, {New ColumnClickEventArgs(3)})
+        ' A click on the Runtime column sorts by its text, a second click the other way.
+        Dim runtimes = Function() list.Items.Cast(Of ListViewItem).Select(Function(i) i.SubItems(3).Text).Where(Function(t) t.EndsWith(" seconds")).ToArray()
+        Dim sortByRuntime As Action = Sub() GetType(ListView).GetMethod("OnColumnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(list, {New ColumnClickEventArgs(3)})
+        sortByRuntime()
+        Assert.Equal({"12 seconds", "7 seconds"}, runtimes())
+        sortByRuntime()
+        Assert.Equal({"7 seconds", "12 seconds"}, runtimes())
         Click(form, "cmdNext")
         Assert.Equal("habitat", Ctl(Of ComboBox)(form, "cboPatchLayerName").Text)
         Assert.NotNull(HPP.MapUtil.GetLayerByName("habitat", _app, HPP.MapUtil.enumLayerType.Vector))

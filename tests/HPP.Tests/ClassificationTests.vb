@@ -16,7 +16,7 @@ Public Class ClassificationTests
     Private ReadOnly _name As String = "hab" & Guid.NewGuid().ToString("N")
     Private ReadOnly _gdb As String = Path.Combine(_folder, "out.gdb"), _patchFile As String = _gdb & "\" & _name
     Private _wizard As Form
-    Private _fields As String
+    Private _fields As String, _seen As String
 
     ''' <summary>land.shp: one square per cell with Code (its class) and Name.</summary>
     Private Function Land() As String
@@ -117,15 +117,17 @@ Public Class ClassificationTests
         Return String.Join(vbLf, Dialogs.AllControls(page).ToList().Select(AddressOf errors.GetError).Where(Function(e) e <> ""))
     End Function
 
-    ''' <summary>From the scenarios page on: output in out.gdb, no report; Finish. Returns the patches' attributes (_fields).</summary>
-    Private Function Finish(addToMap As Boolean, Optional savePage As Action = Nothing) As String()
+    ''' <summary>From the scenarios page on: output in out.gdb, the PDF report when report is given; Finish. Returns the patches' attributes (_fields); the dialogs go to _seen.</summary>
+    Private Function Finish(addToMap As Boolean, Optional savePage As Action = Nothing, Optional report As String = Nothing) As String()
         NextPage()
         If savePage IsNot Nothing Then savePage()
         Directory.CreateDirectory(_gdb)
         Find(Of TextBox)("txtPatchFile").Text = _patchFile
-        Mark("chkGenerateReport", False)
+        Mark("chkGenerateReport", report IsNot Nothing)
+        Find(Of TextBox)("txtReportFile").Text = report
         Mark("chkAddToMap", addToMap)
-        Assert.Equal("", NextPage())
+        _seen = NextPage()
+        If report Is Nothing OrElse report.Length > 0 Then Assert.Equal("", _seen)
         Assert.True(_wizard.IsDisposed)
         Dim patches As IFeatureClass = HPP.MapUtil.ReturnFeatureClass(_patchFile), rows As New List(Of String)
         Dim attributes = Enumerable.Range(0, patches.Fields.FieldCount).Where(Function(i) patches.Fields.Field(i).Type < esriFieldType.esriFieldTypeOID).ToList()
@@ -282,8 +284,10 @@ Public Class ClassificationTests
         Click("cmdBack")
         Classes(True, 0)
         NextPage()
-        ' The road joins the Grass in the corner to the rest.
-        Assert.Equal({"1600 72500 72500 17.9151401225 7.25 1 Habitat 1 True"}, Finish(False))
+        ' The road joins the Grass in the corner to the rest. The report is asked for with no file.
+        Assert.Equal({"1600 72500 72500 17.9151401225 7.25 1 Habitat 1 True"}, Finish(False, report:=""))
+        Assert.Contains("An Error occurred while exporting to the pdf report.", _seen)
+        Assert.Equal({"Page 1 of 1"}, Reports.PagedThrough())
         Assert.NotEqual(_name, HostApplication.Current.Map.Layer(0).Name)
     End Sub
 
@@ -306,6 +310,7 @@ Public Class ClassificationTests
         Pick("cbxLandUseLayer", "roads")
         Pick("cbxLandCoverClass", "2: Meadow")
         Click("btnAddScenario")
+        Dim pdf As String = Path.Combine(_folder, "classification.pdf")
         Dim patches As String() = Finish(True, Sub()
             NextPage()
             Assert.Equal("Please specify the path/name of the patch file.", PageErrors())
@@ -315,13 +320,19 @@ Public Class ClassificationTests
             ESRI.ArcGIS.CatalogUI.GxDialog.Answer = Function(d) _gdb & "\" & names.Dequeue()
             Assert.Contains("Feature class (layer) name can only", Answering(Sub() Click("btnPickPatchFile"), "OK"))
             Assert.Equal(_patchFile, Shown("txtPatchFile"))
-            NextPage()
-            Assert.Equal("Please specify the path/name for the generated report file.", PageErrors())
-        End Sub)
+        End Sub, pdf)
         Assert.Equal({"600 20000 20000 4.94210762 2 2 Meadow 2 True", "800 30000 30000 7.41316143 3 1 Forest 1 False", "800 30000 30000 7.41316143 3 2 Meadow 3 False"}, patches)
         Assert.Equal("Shape_Length Shape_Area Area_Size Area_Acre Area_Hect Cls_Value Cls_Name Patch_ID Is_Border", _fields)
         Assert.Equal(_name, HostApplication.Current.Map.Layer(0).Name)
         Assert.Contains("Classification Type: Unique", File.ReadAllText(_patchFile & ".metadata.xml"))
+        Dim text As String = Reports.PdfText(pdf)
+        For Each expected As String In {"Habitat Classification Report", "Project Name: " & _name, "Project Settings File: ", "Base Data Set: " & _folder & "\land.shp",
+                                        "Value Field: Code", "Name Field: Name", "Minimum Patch Size: 1.5 hectares", "Classification Scheme: Unique",
+                                        "Forest (1) Forest (1)", "Meadow (2) Meadow (2)", "Change Dataset: " & _folder & "\roads.shp", "Change Name: Meadow"}
+            Assert.Contains(expected, text)
+        Next
+        Assert.DoesNotContain("Water", text)
+        Assert.Equal({"Page 1 of 1"}, Reports.PagedThrough())
 
         Open(Path.Combine(_folder, "land.shp"), roads)
         Find(Of ListView)("lstSettingsFiles").Items.Cast(Of ListViewItem).Single(Function(i) i.Text = _name).Selected = True
@@ -334,7 +345,7 @@ Public Class ClassificationTests
         NextPage()
         Assert.Equal("True|roads False 2 Meadow", Shown("chkApplyScenarios", "lstViewScenario"))
         NextPage()
-        Assert.Equal("True|False", Shown("chkAddToMap", "chkGenerateReport"))
+        Assert.Equal("True|True|" & pdf, Shown("chkAddToMap", "chkGenerateReport", "txtReportFile"))
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose

@@ -64,8 +64,8 @@ Public Class DataExplorerTests
         Dim form As Form = Open()
         Choose(form, "cboFieldNames", "AREA")
         Dim figures = {"lblCount", "lblMin", "lblMax", "lblSum", "lblMean", "lblMedian", "lblStdDev"}.Select(Function(n) Ctl(Of Label)(form, n).Text)
-        ' 1, 2, 3, 4, 5, 9: sum 24, mean 4, median 3.5, standard deviation sqrt(40 / 6).
-        Assert.Equal(New String() {"6", "1.00", "9.00", "24.00", "4.00", "3.50", "2.58"}, figures.ToArray())
+        ' 1, 2, 3, 4, 5, 9: sum 24, mean 4, median 3.5, sample standard deviation sqrt(40 / 5).
+        Assert.Equal(New String() {"6", "1.00", "9.00", "24.00", "4.00", "3.50", "2.83"}, figures.ToArray())
         Dim chart As Dundas.Charting.WinControl.Chart = Ctl(Of Dundas.Charting.WinControl.Chart)(form, "chrtHistogram")
         Dim columns = chart.Series("AREA").Points
         Assert.Equal(15, columns.Count)
@@ -146,7 +146,7 @@ Public Class DataExplorerTests
         Dim query As TextBox = Ctl(Of TextBox)(form, "txtQuery")
         Assert.Contains("Please enter a query.", Click(form, "cmdVerify"))
         query.Text = "AREA >"
-        Assert.DoesNotContain("successfully verified", Click(form, "cmdVerify"))
+        Assert.Contains("There was an error with the query: ", Click(form, "cmdVerify"))
         query.Text = "AREA > 100"
         Assert.Contains("No records were returned from the query.", Click(form, "cmdVerify"))
         query.Text = "AREA > 4" : query.SelectionStart = query.Text.Length
@@ -171,20 +171,39 @@ Public Class DataExplorerTests
     End Sub
 
     <Fact>
-    Public Sub SaveResultAsWritesAndAddsTheQueriedFeatures()
+    Public Sub SaveResultAsWritesAndAddsTheQueriedFeaturesWithItsProjectReport()
         Dim form As Form = Open()
         Choose(form, "cboFieldNames", "AREA")
         Ctl(Of TextBox)(form, "txtQuery").Text = "AREA >= 3"
-        Dim output As String = System.IO.Path.Combine(_folder, "big.shp")
-        ESRI.ArcGIS.CatalogUI.GxDialog.Answer = Function(d) Nothing
-        Assert.Contains("you did not specify", Click(form, "cmdSave"))
-        ESRI.ArcGIS.CatalogUI.GxDialog.Answer = Function(d) output
-        Click(form, "cmdSave", "No")
-        ESRI.ArcGIS.CatalogUI.GxDialog.Answer = Nothing
-        Dim added As IFeatureLayer = CType(_app.Map.Layer(0), IFeatureLayer)
-        Assert.Equal(4, added.FeatureClass.FeatureCount(Nothing))
-        Assert.Contains("AREA >= 3", CType(added, ILayerGeneralProperties).LayerDescription)
-        Assert.True(System.IO.File.Exists(output))
+        Dim output As String = System.IO.Path.Combine(_folder, "big.shp"), pdf As String = System.IO.Path.Combine(_folder, "project.pdf")
+        Try
+            ESRI.ArcGIS.CatalogUI.GxDialog.Answer = Function(d) Nothing
+            Assert.Contains("you did not specify", Click(form, "cmdSave"))
+            ESRI.ArcGIS.CatalogUI.GxDialog.Answer = Function(d) output
+            Using dialogs As New Dialogs("Yes")
+                ' Mono's save dialog: type the report's file name and press Save.
+                dialogs.OnShown = Sub(window)
+                                      If window.Text <> "Save As" Then Return
+                                      window.Controls.OfType(Of ComboBox)().First(Function(c) c.GetType() Is GetType(ComboBox) AndAlso c.DropDownStyle = ComboBoxStyle.DropDown).Text = pdf
+                                      dialogs.Answer = "Save"
+                                  End Sub
+                Ctl(Of Button)(form, "cmdSave").PerformClick()
+            End Using
+            Dim added As IFeatureLayer = CType(_app.Map.Layer(0), IFeatureLayer)
+            Assert.Equal(4, added.FeatureClass.FeatureCount(Nothing))
+            Assert.Contains("AREA >= 3", CType(added, ILayerGeneralProperties).LayerDescription)
+            Assert.True(System.IO.File.Exists(output))
+            Dim text As String = Reports.PdfText(pdf).Replace("\", "/")
+            For Each expected As String In {"Data Explorer Project Report", "Source Layer: land", "Source Dataset: " & System.IO.Path.Combine(_folder, "land.shp"),
+                                            "Query: AREA >= 3", "New Feature Class: " & System.IO.Path.Combine(_folder, "big"), "Feature Count: 4"}
+                Assert.Contains(expected, text)
+            Next
+            ' The report's file dialog closed with no name.
+            ESRI.ArcGIS.CatalogUI.GxDialog.Answer = Function(d) System.IO.Path.Combine(_folder, "big2.shp")
+            Assert.Contains("The report is not generated because you did not specify " & vbCrLf & "a file name.", Click(form, "cmdSave", "Yes"))
+        Finally
+            ESRI.ArcGIS.CatalogUI.GxDialog.Answer = Nothing
+        End Try
         Close(form)
     End Sub
 

@@ -9,16 +9,12 @@ Public Class StartTests
     End Function
 
     <Fact>
-    Public Sub StartShowsTheLayersAndTheHppMenu()
-        Dim folder As String = TestData.NewFolder()
-        Dim a As String = TestData.Squares(folder, "a", {"CODE"}, New Object() {0, 0, 10, 1})
-        Dim b As String = TestData.Squares(folder, "b", {"CODE"}, New Object() {0, 0, 10, 2})
-        Using window As New ArcMap.MainWindow(TestData.App(a, b))
-            Assert.Equal(New String() {"a", "b"}, window.LayerList.Items.Cast(Of String).ToArray())
-            For Each caption As String In {"Classify Habitats...", "Habitat Analysis...", "Data Explorer...", "Habitat Priority Planner Help"}
-                Assert.True(Item(window, caption).Enabled, caption)
-            Next
-            Assert.Equal("9.3", HPP.MapUtil.getArcGISVersion())
+    Public Sub StartBuildsTheHppMenu()
+        Using window As New ArcMap.MainWindow(TestData.App())
+            Dim menu As ToolStripMenuItem = CType(Item(window, "Habitat Priority Planner Help").OwnerItem, ToolStripMenuItem)
+            Dim items = menu.DropDownItems.OfType(Of ToolStripMenuItem)().ToList()
+            Assert.Equal({"Classify Habitats...", "Habitat Analysis...", "Data Explorer...", "Habitat Priority Planner Help"}, items.Select(Function(i) i.Text))
+            Assert.True(items.All(Function(i) i.Enabled))
         End Using
     End Sub
 

@@ -1,4 +1,6 @@
 Imports System.IO
+Imports System.Text.RegularExpressions
+Imports Xunit
 Imports ESRI.ArcGIS.Framework
 Imports NetTopologySuite.Features
 Imports NetTopologySuite.Geometries
@@ -90,5 +92,37 @@ Public Class TestData
     Public Shared Function App(ByVal ParamArray files As String()) As HostApplication
         ArcMap.Program.WriteArcGISVersion()
         Return HostApplication.Create(files)
+    End Function
+End Class
+
+''' <summary>The PDF reports and the report viewer, read back as a user would.</summary>
+Public Class Reports
+    ''' <summary>The PDF's text as pdftotext reads it, runs of blanks made one space.</summary>
+    Public Shared Function PdfText(ByVal file As String) As String
+        Dim info As New ProcessStartInfo("pdftotext", "-layout """ & file & """ -") With {.UseShellExecute = False, .RedirectStandardOutput = True}
+        Using p As Process = Process.Start(info)
+            Dim text As String = p.StandardOutput.ReadToEnd()
+            p.WaitForExit()
+            Return Regex.Replace(text, "[ \t]+", " ")
+        End Using
+    End Function
+
+    ''' <summary>Pages through the newest report viewer with Next, checking each page is drawn; gives the page labels and closes the viewers.</summary>
+    Public Shared Function PagedThrough() As String()
+        Dim viewer As HPP.ReportViewer = Application.OpenForms.OfType(Of HPP.ReportViewer)().Last()
+        Dim find As Func(Of String, Control) = Function(name) viewer.Controls.Find(name, True).Single()
+        Dim labels As New List(Of String)
+        Do
+            labels.Add(find("lblPage").Text)
+            Dim page As Bitmap = CType(CType(find("picPage"), PictureBox).Image, Bitmap)
+            ' Something is drawn inside the page's grey border.
+            Assert.Contains(Enumerable.Range(1, page.Height \ 4 - 1), Function(y) Enumerable.Range(1, page.Width \ 4 - 1).Any(Function(x) page.GetPixel(x * 4, y * 4).GetBrightness() < 0.5))
+            If Not find("btnNext").Enabled Then Exit Do
+            CType(find("btnNext"), Button).PerformClick()
+        Loop
+        For Each form As HPP.ReportViewer In Application.OpenForms.OfType(Of HPP.ReportViewer)().ToList()
+            form.Close()
+        Next
+        Return labels.ToArray()
     End Function
 End Class
