@@ -96,7 +96,7 @@ Namespace ESRI.ArcGIS.Geoprocessing
                 Case "buildrasterattributetable" : If Toolbox(suffix, "management") Then Return BuildRasterAttributeTable()
                 Case "layertokml"
                     ' The 3D Analyst tool needs that extension's licence, which is never granted here.
-                    If suffix = "3d" Then Throw New GPToolException("ERROR 000824: The tool is not licensed. " & toolName & " needs the 3D Analyst extension.")
+                    If suffix = "3d" Then Throw New GPToolException("The tool is not licensed. " & toolName & " needs the 3D Analyst extension.")
                     If Toolbox(suffix, "conversion") Then Return GPKml.LayerToKml(Me)
             End Select
             Throw New GPToolException("The tool " & toolName & " is not available in this geoprocessor.")
