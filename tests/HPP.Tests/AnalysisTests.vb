@@ -59,6 +59,13 @@ Public Class AnalysisTests
         Return Application.OpenForms.OfType(Of HabitatAnalysisWizard)().Last()
     End Function
 
+    ''' <summary>A settings file, serialised as the wizards write theirs.</summary>
+    Private Shared Sub WriteXml(Of T)(ByVal settings As T, ByVal file As String)
+        Using w As New StreamWriter(file)
+            Call New Xml.Serialization.XmlSerializer(GetType(T)).Serialize(w, settings)
+        End Using
+    End Sub
+
     Private Shared Function Ctl(Of T As Control)(ByVal form As Form, ByVal name As String) As T
         Return CType(form.Controls.Find(name, True).Single(), T)
     End Function
@@ -164,9 +171,7 @@ Public Class AnalysisTests
         Dim classification As New HabitatClassificationSettings With {.outputPatchFile = HPP.MapUtil.getLayerFileName("patches", _app), .landCoverFile = "landcover.shp",
             .classificationType = "Multiple Classes", .landCoverClasses = {New HabitatClassificationSettings.LandCoverClass With {.className = "Oak", .classValue = 7, .reclassification = True, .newName = "Forest", .newValue = 1}}}
         Dim classificationFile As String = Path.Combine(AppUtil.getAppDocumentPath("Patch Settings"), "analysis-test-" & Guid.NewGuid().ToString("N") & ".xml")
-        Using w As New StreamWriter(classificationFile)
-            Call New Xml.Serialization.XmlSerializer(GetType(HabitatClassificationSettings)).Serialize(w, classification)
-        End Using
+        WriteXml(classification, classificationFile)
         Dim pdf As String = Path.Combine(_folder, "analysis.pdf")
         Try
             Assert.Equal("", Finish(form, "landscape", report:=pdf))
@@ -391,14 +396,10 @@ Public Class AnalysisTests
             .kmlFile = _folder & "\old.kmz", .dateCreated = "2020-01-01 10:00", .processingTime = "7 seconds",
             .customAnalyses = {New HabitatAnalysisSettings.CustomAnalysis With {.analysisType = "Count", .layerName = "streams", .layerFile = _folder & "\roads.shp", .fieldName = "N"}}}
         Dim saved As String = Path.Combine(_folder, "old.xml")
-        Using w As New StreamWriter(saved)
-            Call New Xml.Serialization.XmlSerializer(GetType(HabitatAnalysisSettings)).Serialize(w, settings)
-        End Using
+        WriteXml(settings, saved)
         ' Another analysis in the settings folder, listed when the wizard opens.
         settings.processingTime = "12 seconds"
-        Using w As New StreamWriter(Path.Combine(AppUtil.getAppDocumentPath("Analysis Settings"), "listed-" & Guid.NewGuid().ToString("N") & ".xml"))
-            Call New Xml.Serialization.XmlSerializer(GetType(HabitatAnalysisSettings)).Serialize(w, settings)
-        End Using
+        WriteXml(settings, Path.Combine(AppUtil.getAppDocumentPath("Analysis Settings"), "listed-" & Guid.NewGuid().ToString("N") & ".xml"))
         Dim form As Form = Open()
         Dim browse = Function(file As String)
             Using dialogs As New Dialogs()

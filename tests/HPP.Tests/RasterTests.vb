@@ -200,16 +200,13 @@ Public Class RasterTests
         nextPage()
         find("txtPatchFile").Text = _gdb & "\habitat"
         CType(find("chkGenerateReport"), CheckBox).Checked = False
-        Dim details As String = Nothing
+        Dim shown As String() = Nothing
         Using dialogs As New Dialogs()
-            dialogs.OnShown = Sub(window)
-                                  Dialogs.AllControls(window).OfType(Of Button)().First(Function(b) b.Text = "Details").PerformClick()
-                                  details = window.Text & ": " & Dialogs.AllControls(window).OfType(Of TextBox)().First().Text
-                              End Sub
+            dialogs.OnShown = Sub(window) shown = Dialogs.ErrorReport(window)
             CType(find("cmdNext"), Button).PerformClick()
         End Using
-        Assert.StartsWith("HPP Classification Error: ", details)
-        Assert.Contains("You must have the Spatial Analyst Extension to run this tool.", details)
+        Assert.Equal("HPP Classification Error", shown(0))
+        Assert.Contains("You must have the Spatial Analyst Extension to run this tool.", shown(2))
         Using New Dialogs("Yes")
             wizard.Close()
         End Using

@@ -15,18 +15,13 @@ Public Class ReportTests
         Dim layer As ILayer = TestData.App(patches).Map.Layer(0)
         Dim kmz As String = Path.Combine(_folder, "patches.kmz")
         ' At "9.3" the code takes the 3D Analyst tool, whose licence is refused.
-        Dim summary As String = Nothing, details As String = Nothing
+        Dim shown As String() = Nothing
         Using dialogs As New Dialogs()
-            dialogs.OnShown = Sub(window)
-                                  Dim box As TextBox = Dialogs.AllControls(window).OfType(Of TextBox)().First()
-                                  summary = box.Text
-                                  Dialogs.AllControls(window).OfType(Of Button)().First(Function(b) b.Text = "Details").PerformClick()
-                                  details = box.Text
-                              End Sub
+            dialogs.OnShown = Sub(window) shown = Dialogs.ErrorReport(window)
             MapUtil.saveLayerAsKml(layer, kmz)
         End Using
-        Assert.Equal("Failed to export layer as KML document.", summary)
-        Assert.Contains("The tool is not licensed. LayerToKML_3d needs the 3D Analyst extension.", details)
+        Assert.Equal("Failed to export layer as KML document.", shown(1))
+        Assert.Contains("The tool is not licensed. LayerToKML_3d needs the 3D Analyst extension.", shown(2))
         Assert.False(File.Exists(kmz))
 
         ' A version that compares above "9.3" takes the conversion tool.

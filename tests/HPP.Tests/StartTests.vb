@@ -40,20 +40,14 @@ Public Class StartTests
 
     <Fact>
     Public Sub ReportExceptionShowsSummaryAndDetails()
-        Dim summary As String = Nothing, details As String = Nothing, title As String = Nothing
+        Dim shown As String() = Nothing
         Using dialogs As New Dialogs()
-            dialogs.OnShown = Sub(window)
-                                  Dim box As TextBox = Dialogs.AllControls(window).OfType(Of TextBox)().First()
-                                  title = window.Text
-                                  summary = box.Text
-                                  Dialogs.AllControls(window).OfType(Of Button)().First(Function(b) b.Text = "Details").PerformClick()
-                                  details = box.Text
-                              End Sub
+            dialogs.OnShown = Sub(window) shown = Dialogs.ErrorReport(window)
             AppUtil.reportException(New InvalidOperationException("layer is gone"), Nothing, "HPP Analysis Error", Nothing, "<settings>state</settings>")
         End Using
-        Assert.Equal("HPP Analysis Error", title)
-        Assert.Equal("layer is gone", summary)
-        Assert.Contains("System.InvalidOperationException: layer is gone", details)
-        Assert.Contains("<settings>state</settings>", details)
+        Assert.Equal("HPP Analysis Error", shown(0))
+        Assert.Equal("layer is gone", shown(1))
+        Assert.Contains("System.InvalidOperationException: layer is gone", shown(2))
+        Assert.Contains("<settings>state</settings>", shown(2))
     End Sub
 End Class

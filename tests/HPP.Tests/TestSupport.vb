@@ -44,6 +44,14 @@ Public Class Dialogs
         Return String.Join(" ", AllControls(window).Select(Function(c) c.Text))
     End Function
 
+    ''' <summary>The error report window's title, summary and, after its Details button is pressed, details.</summary>
+    Public Shared Function ErrorReport(ByVal window As Form) As String()
+        Dim box As TextBox = AllControls(window).OfType(Of TextBox)().First()
+        Dim summary As String = box.Text
+        AllControls(window).OfType(Of Button)().First(Function(b) b.Text = "Details").PerformClick()
+        Return {window.Text, summary, box.Text}
+    End Function
+
     Public Shared Function AllControls(ByVal parent As Control) As IEnumerable(Of Control)
         Return parent.Controls.Cast(Of Control).SelectMany(Function(c) {c}.Concat(AllControls(c)))
     End Function
