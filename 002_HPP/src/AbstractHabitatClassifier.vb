@@ -281,6 +281,7 @@ Public MustInherit Class AbstractHabitatClassifier
     Protected Sub buildDefaultHabitatFields(ByVal pFeatureClass As IFeatureClass)
         Dim cntTotal As Integer = pFeatureClass.FeatureCount(Nothing)
         Dim progressHelper As New ProgressHelper(cntTotal, "Calculating Habitat Fields", Me._hWnd, Nothing)
+        Dim pFeatureCursor As IFeatureCursor = Nothing
         Try
             GC.Collect()
 
@@ -335,7 +336,7 @@ Public MustInherit Class AbstractHabitatClassifier
 
             ' The cursor recycles its feature, so each feature must be written with UpdateFeature
             ' before the next call to NextFeature.
-            Dim pFeatureCursor As IFeatureCursor = pFeatureClass.Update(Nothing, True)
+            pFeatureCursor = pFeatureClass.Update(Nothing, True)
             Dim pFeature As IFeature = pFeatureCursor.NextFeature()
             Dim intPatchId As Integer = 1
             Dim count As Integer = 0
@@ -374,11 +375,11 @@ Public MustInherit Class AbstractHabitatClassifier
                 End If
             Loop
 
-            If Marshal.IsComObject(pFeatureCursor) Then Marshal.FinalReleaseComObject(pFeatureCursor)
         Catch Err As Exception
             Throw New Exception("Unable to create or populate some default patch fields because: " & Err.Message, Err)
         Finally
-            ' Closes the progress dialog even when the pass fails.
+            ' Closes the progress dialog and releases the cursor even when the pass fails.
+            If Not pFeatureCursor Is Nothing AndAlso Marshal.IsComObject(pFeatureCursor) Then Marshal.FinalReleaseComObject(pFeatureCursor)
             progressHelper.KillDialog()
         End Try
     End Sub

@@ -256,6 +256,8 @@ Public Class FeatureHabitatClassifier
             Dim pF As IFeature = pFC.CreateFeature()
             pF.Shape = _pClipPolygon
             pF.Store()
+            If Marshal.IsComObject(pF) Then Marshal.FinalReleaseComObject(pF)
+            If Marshal.IsComObject(pFC) Then Marshal.FinalReleaseComObject(pFC)
 
             Return "SavedClipPolygon.shp"
         Catch ex As Exception

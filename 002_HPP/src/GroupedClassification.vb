@@ -144,6 +144,9 @@ Public Class GroupedClassification
 
     Private Sub trvHabitatGroups_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles trvHabitatGroups.MouseUp
         If e.Button = Windows.Forms.MouseButtons.Right Then
+            ' A right-click selects the node under the pointer, so the menu acts on that node.
+            Dim node As TreeNode = trvHabitatGroups.GetNodeAt(e.X, e.Y)
+            If Not node Is Nothing Then trvHabitatGroups.SelectedNode = node
             Dim tag As String = trvHabitatGroups.SelectedNode.Tag.ToString
             ' Item 0 is Delete and item 1 is Rename, following the order set in the designer.
             ContextMenuStrip1.Items(0).Enabled = tag = "Group" OrElse tag = "LandClass" 'delete enabled

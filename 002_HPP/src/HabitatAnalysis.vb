@@ -153,6 +153,7 @@ Public Class HabitatAnalysis
         If _settings.calculateProximity Then analysisCount += 1
         If _settings.customAnalyses IsNot Nothing Then analysisCount += _settings.customAnalyses.Length
         If _settings.generateReport Then analysisCount += 1
+        If _settings.generateKml Then analysisCount += 1
 
         Dim progFrm As New ProgressHelper(analysisCount, "Habitat Analysis", _hWnd, Nothing)
 

@@ -269,9 +269,9 @@ Class HabitatAnalysisReporter
         Try
             For Each patchFile In aryFiles
                 Dim mySerializer As New System.Xml.Serialization.XmlSerializer(GetType(HabitatClassificationSettings))
-                Dim myFileStream As New System.IO.StreamReader(patchFile)
-                newSettings = CType(mySerializer.Deserialize(myFileStream), HabitatClassificationSettings)
-                myFileStream.Close()
+                Using myFileStream As New System.IO.StreamReader(patchFile)
+                    newSettings = CType(mySerializer.Deserialize(myFileStream), HabitatClassificationSettings)
+                End Using
                 If UCase(newSettings.outputPatchFile) Like UCase(outputFile) Then
                     Return newSettings
                 End If
@@ -346,6 +346,7 @@ Class HabitatAnalysisReporter
             .Field = strFieldName
         End With
         CalculateStatistics = pDataset.Statistics
+        If System.Runtime.InteropServices.Marshal.IsComObject(pFeatCursor) Then System.Runtime.InteropServices.Marshal.FinalReleaseComObject(pFeatCursor)
     End Function
     Private Function CalculateMedian(ByVal strFieldName As String, ByVal strLandCoverClass As String) As Decimal
         Dim values As New List(Of Decimal)

@@ -292,8 +292,8 @@ Public Class HabitatAnalysisWizard
     End Sub
 
     Private Sub cboDistanceUnits_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cboDistanceUnits.SelectedIndexChanged
-        Me.lblCoreBuff.Text = Me.cboDistanceUnits.SelectedItem.ToString
-        Me.lblProxBuff.Text = Me.cboDistanceUnits.SelectedItem.ToString
+        Me.lblCoreBuff.Text = CStr(Me.cboDistanceUnits.SelectedItem)
+        Me.lblProxBuff.Text = CStr(Me.cboDistanceUnits.SelectedItem)
     End Sub
 
     Private Sub cmdOpenPatchLayer_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOpenPatchLayer.Click
@@ -418,8 +418,8 @@ Public Class HabitatAnalysisWizard
 
                     If (Me.lstCustomAnalyses.Items.Count > 0) Then
                         ' Field names must be unique across custom analyses. The Hashtable
-                        ' compares case-sensitively, so "Dist" and "dist" both pass.
-                        Dim htFields As New Hashtable
+                        ' ignores case, as the geodatabase does, so "Dist" and "dist" clash.
+                        Dim htFields As New Hashtable(StringComparer.OrdinalIgnoreCase)
                         For Each item As ListViewItem In Me.lstCustomAnalyses.Items
                             Dim strName As String = item.SubItems(3).Text
                             If (htFields.ContainsKey(strName)) Then
@@ -519,12 +519,11 @@ Public Class HabitatAnalysisWizard
             readerSettings.XmlResolver = Nothing
             ' With CloseInput set, closing the reader also closes the StreamReader.
             readerSettings.CloseInput = True
-            Dim r As System.Xml.XmlReader
-            r = System.Xml.XmlReader.Create(New System.IO.StreamReader(settingsFile), readerSettings)
-            Dim reimported As HabitatAnalysisSettings
-            reimported = CType(_xmlSerializer.Deserialize(r), HabitatAnalysisSettings)
-            r.Close()
-            Return reimported
+            Using r As System.Xml.XmlReader = System.Xml.XmlReader.Create(New System.IO.StreamReader(settingsFile), readerSettings)
+                Dim reimported As HabitatAnalysisSettings
+                reimported = CType(_xmlSerializer.Deserialize(r), HabitatAnalysisSettings)
+                Return reimported
+            End Using
 
         Catch ex As Exception
             AppUtil.reportException(ex, "The following file does not seem to be a valid Habitat Analysis Settings file:" & vbCrLf & _
@@ -677,10 +676,10 @@ Public Class HabitatAnalysisWizard
                 ' Set option for kml creation based on arcgis version
                 If tabctrlHabitatAnalysis.SelectedTab.Name = tabOutput.Name Then
                     Dim sVer As String = MapUtil.getArcGISVersion
-                    If String.Compare(sVer, "9.3") = -1 AndAlso chkGenerateKml.Checked = True Then
+                    If Val(sVer) < 9.3 AndAlso chkGenerateKml.Checked = True Then
                         chkGenerateKml.Checked = False
                     End If
-                    chkGenerateKml.Enabled = String.Compare(sVer, "9.3") = 1
+                    chkGenerateKml.Enabled = Val(sVer) >= 9.3
                 End If
 
             Else

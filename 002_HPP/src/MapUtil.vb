@@ -597,10 +597,10 @@ Public Class MapUtil
         Try
             pMxDoc = pApp.Document
             pMap = pMxDoc.FocusMap
-            ' Searches every layer of the focus map, group members included, and returns the first
-            ' exact, case-sensitive name match. If two layers share a name, the first in
-            ' enumeration order always wins.
-            pEnumLayer = pMap.Layers(Nothing, True)
+            ' Searches every layer of the requested type in the focus map, group members included,
+            ' and returns the first exact, case-sensitive name match. If two layers share a name,
+            ' the first in enumeration order always wins.
+            pEnumLayer = pMap.Layers(aUid, True)
 
             pEnumLayer.Reset()
             pLayer = pEnumLayer.Next
@@ -632,7 +632,7 @@ Public Class MapUtil
 
         Try
             ' Same search as the overload above, over the given map.
-            pEnumLayer = pMap.Layers(Nothing, True)
+            pEnumLayer = pMap.Layers(aUid, True)
             pEnumLayer.Reset()
             pLayer = pEnumLayer.Next
             Do Until pLayer Is Nothing

@@ -308,8 +308,11 @@ Public Class PatchClasses
                 writer.WriteLine("Value, Description")
                 Dim listViewItem As ListViewItem
                 For Each listViewItem In lstLandCoverClasses.Items
-                    ' Each class is written as one line, e.g. "3, Wetland", under the header line.
-                    writer.WriteLine(listViewItem.Text + ", " + listViewItem.SubItems(1).Text)
+                    ' Each class is written as one line, e.g. "3, Wetland", under the header line. A
+                    ' description holding a comma or a quote is quoted, e.g. "4, ""Marsh, wet""".
+                    Dim description As String = listViewItem.SubItems(1).Text
+                    If description.Contains(",") OrElse description.Contains("""") Then description = """" + description.Replace("""", """""") + """"
+                    writer.WriteLine(listViewItem.Text + ", " + description)
                 Next listViewItem
                 writer.Flush()
                 writer.Close()
@@ -418,6 +421,7 @@ Public Class PatchClasses
         ' 100 rows gives 5 + 2 * 100 = 205.
         Dim MaxToAdd As Integer = 5 + 2 * table.RowCount(Nothing)
         Dim addProgressBar As New ProgressHelper(MaxToAdd, "Creating Value Field from Name Field", Me._wizard.Handle.ToInt32(), Nothing)
+        Dim cursor As ICursor = Nothing
         Try
             addProgressBar.Advance("Creating the value field...")
             Dim newField As IField = MapUtil.TableUtil.CreateField(valueFieldPrefix, ESRI.ArcGIS.Geodatabase.esriFieldType.esriFieldTypeInteger, 80, 2, valueFieldPrefix)
@@ -436,7 +440,7 @@ Public Class PatchClasses
             Dim uniqueValues As New SortedDictionary(Of String, Integer)
             ' A recycling cursor reuses the row object, so only the key string is kept from each
             ' row.
-            Dim cursor As ICursor = table.Search(Nothing, True)
+            cursor = table.Search(Nothing, True)
             Dim row As IRow = cursor.NextRow()
             Dim key As String
             While Not row Is Nothing
@@ -469,6 +473,7 @@ Public Class PatchClasses
 
             addProgressBar.Advance("Updating the value field...")
 
+            If Runtime.InteropServices.Marshal.IsComObject(cursor) Then Runtime.InteropServices.Marshal.FinalReleaseComObject(cursor)
             cursor = table.Update(Nothing, True)
             row = cursor.NextRow()
             While Not row Is Nothing
@@ -493,6 +498,7 @@ Public Class PatchClasses
         Finally
             ' In Finally, so the COM references are released even when creating or filling the
             ' field fails.
+            If Not cursor Is Nothing AndAlso Runtime.InteropServices.Marshal.IsComObject(cursor) Then Runtime.InteropServices.Marshal.FinalReleaseComObject(cursor)
             If Runtime.InteropServices.Marshal.IsComObject(table) Then Runtime.InteropServices.Marshal.FinalReleaseComObject(table)
             If Runtime.InteropServices.Marshal.IsComObject(layer) Then Runtime.InteropServices.Marshal.FinalReleaseComObject(layer)
             addProgressBar.KillDialog()

@@ -43,9 +43,9 @@ Public Class PatchSave
     End Property
     Public ReadOnly Property kmlFile() As String
         Get
-            ' Gives Nothing when KML is unchecked or the path is blank, so callers can test for
-            ' Nothing instead of checking the box.
-            If chkGenerateKml.Checked AndAlso txtKmlFile.Text.Trim.Length > 0 Then
+            ' Gives Nothing when KML is off (unchecked or disabled) or the path is blank, so callers
+            ' can test for Nothing instead of checking the box.
+            If generateKml AndAlso txtKmlFile.Text.Trim.Length > 0 Then
                 Return txtKmlFile.Text.Trim
             End If
             Return Nothing
@@ -91,7 +91,7 @@ Public Class PatchSave
         ' Clear first so error icons from an earlier check do not linger. Only the first failing
         ' check is flagged, and the page stops there.
         ErrorProvider.Clear()
-        If txtPatchFile.Text Is Nothing OrElse txtPatchFile.Text.Length = 0 Then
+        If txtPatchFile.Text Is Nothing OrElse txtPatchFile.Text.Trim.Length = 0 Then
             'do a check for null input for Feature File
             ErrorProvider.SetError(txtPatchFile, "Please specify the path/name of the patch file.")
             Return False
@@ -99,7 +99,7 @@ Public Class PatchSave
             'do a check for file existance in Feature File
             ErrorProvider.SetError(txtPatchFile, "Feature file already exists.  Please select another name or location.")
             Return False
-        ElseIf chkGenerateKml.Checked AndAlso txtKmlFile.Text.Trim.Length = 0 Then
+        ElseIf generateKml AndAlso txtKmlFile.Text.Trim.Length = 0 Then
             'do a check for null input for KML File
             ErrorProvider.SetError(txtKmlFile, "Please specify the path/name for the generated KML file.")
             Return False
@@ -121,11 +121,11 @@ Public Class PatchSave
                 txtReportFile.Text = _wizard.settings.reportFile
             End If
             Dim strArcGISVer As String = MapUtil.getArcGISVersion
-            ' These are string compares, not numeric ones, so versions are ranked by text order.
-            If String.Compare(strArcGISVer, "9.3") = -1 AndAlso chkGenerateKml.Checked Then
+            ' The version is compared as a number, so "10.0" ranks above "9.3".
+            If Val(strArcGISVer) < 9.3 AndAlso chkGenerateKml.Checked Then
                 chkGenerateKml.Checked = False
             End If
-            chkGenerateKml.Enabled = String.Compare(strArcGISVer, "9.3") = 1
+            chkGenerateKml.Enabled = Val(strArcGISVer) >= 9.3
             _initialized = True
         End If
     End Sub

@@ -115,6 +115,8 @@ Public Class RasterHabitatClassifier
             If Not _settings.landUseScenarios Is Nothing Then
                 _progressor.Advance("Processing landuse scenarios...")
                 newLCRaster = applyLandUseScenarios(pLCAnalysisRaster)
+                ' The clipped raster is in the temp workspace; the layer's own raster is kept.
+                If Not pLCAnalysisRaster Is pLCDataset AndAlso Marshal.IsComObject(pLCAnalysisRaster) Then Marshal.FinalReleaseComObject(pLCAnalysisRaster)
             Else
                 newLCRaster = pLCAnalysisRaster
             End If
@@ -235,6 +237,10 @@ Public Class RasterHabitatClassifier
                 pMapAlgebraOp.BindRaster(pLCRaster, "landcover")
                 Dim myFormula As String = pmyFormula & "[landcover])"
                 Dim myChangedLCRaster As IRaster = pMapAlgebraOp.Execute(myFormula)
+                ' The scenario rasters are in the temp workspace, so they are released before it is removed.
+                For iRasterNumber = 0 To LuScenarioRasters.Count - 1
+                    If Marshal.IsComObject(LuScenarioRasters.Element(iRasterNumber)) Then Marshal.FinalReleaseComObject(LuScenarioRasters.Element(iRasterNumber))
+                Next
                 Return myChangedLCRaster
             End If
             Return Nothing

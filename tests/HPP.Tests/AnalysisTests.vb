@@ -434,7 +434,18 @@ Public Class AnalysisTests
         Assert.True(Ctl(Of CheckBox)(form, "chkOverwriteExisting").Checked)
         Assert.Equal("miles", Ctl(Of ComboBox)(form, "cboDistanceUnits").Text)
         Assert.Equal("streams", Ctl(Of ListView)(form, "lstCustomAnalyses").Items(0).SubItems(1).Text)
+        ' On to the output page at ArcGIS 10.0, which compares above 9.3 as a number: the KML option stays on.
+        Microsoft.Win32.Registry.SetValue("HKEY_LOCAL_MACHINE\SOFTWARE\ESRI\ArcGIS", "RealVersion", "10.0")
+        Try
+            Click(form, "cmdNext")
+            Click(form, "cmdNext")
+            Click(form, "cmdNext")
+        Finally
+            ArcMap.Program.WriteArcGISVersion()
+        End Try
+        Assert.Equal("tabOutput", Page(form))
         Assert.True(Ctl(Of CheckBox)(form, "chkGenerateKml").Checked)
+        Assert.True(Ctl(Of CheckBox)(form, "chkGenerateKml").Enabled)
         Assert.Equal(_folder & "\old.kmz", Ctl(Of TextBox)(form, "txtKmlFile").Text)
     End Sub
 

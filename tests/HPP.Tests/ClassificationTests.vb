@@ -244,6 +244,13 @@ Public Class ClassificationTests
         Next
         NextPage()
         Assert.Equal("Land class ""2: Grass"" cannot be reclassified to two habitat groups ""Meadow"" and ""New Habitat Class 3"" at the same time.", PageErrors())
+        ' A right-click selects the node under the pointer, so the menu's Delete removes that node.
+        tree.SelectedNode = group("Woods")
+        Dim grass As TreeNode = group("New Habitat Class 3").Nodes(0)
+        Raise(tree, "OnMouseUp", New MouseEventArgs(MouseButtons.Right, 1, grass.Bounds.X + 2, grass.Bounds.Y + 2, 0))
+        tree.ContextMenuStrip.Items(0).PerformClick()
+        tree.ContextMenuStrip.Close()
+        Assert.Equal(0, group("New Habitat Class 3").Nodes.Count)
         tree.SelectedNode = group("New Habitat Class 3")
         Raise(tree, "OnKeyDown", New KeyEventArgs(Keys.Delete))
         NextPage()
@@ -314,6 +321,8 @@ Public Class ClassificationTests
         Dim patches As String() = Finish(True, Sub()
             NextPage()
             Assert.Equal("Please specify the path/name of the patch file.", PageErrors())
+            ' KML is offered from ArcGIS 9.3 on, the version the start writes.
+            Assert.True(Find(Of CheckBox)("chkGenerateKml").Enabled)
             Answering(Sub() Click("btnCreateFileGeodb"), "OK", _gdb)
             Assert.Contains("Directory or file exists: " & _gdb, Answering(Sub() Click("btnCreateFileGeodb"), "OK", _gdb))
             Dim names As New Queue(Of String)({"1st", _name})
@@ -344,8 +353,15 @@ Public Class ClassificationTests
         Assert.Equal("True|1: Forest,2: Meadow", Shown("optUnique", "lstLandClasses"))
         NextPage()
         Assert.Equal("True|roads False 2 Meadow", Shown("chkApplyScenarios", "lstViewScenario"))
-        NextPage()
+        ' Versions compare as numbers: 10.0 is above 9.3.
+        Microsoft.Win32.Registry.SetValue("HKEY_LOCAL_MACHINE\SOFTWARE\ESRI\ArcGIS", "RealVersion", "10.0")
+        Try
+            NextPage()
+        Finally
+            ArcMap.Program.WriteArcGISVersion()
+        End Try
         Assert.Equal("True|True|" & pdf, Shown("chkAddToMap", "chkGenerateReport", "txtReportFile"))
+        Assert.True(Find(Of CheckBox)("chkGenerateKml").Enabled)
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
