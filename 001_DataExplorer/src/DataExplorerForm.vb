@@ -391,17 +391,19 @@ Public Class DataExplorerForm
 #Region "Query Operators"
     Private Sub cmdAnd_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdAnd.Click
         Dim strQuery As String = txtQuery.Text
+        Dim intCaret As Integer = Me.txtQuery.SelectionStart
         ' Inserted at the caret with a space on each side so it does not run into the neighboring
         ' text, e.g. "A = 1" and "B = 2" become "A = 1 AND B = 2".
-        Me.txtQuery.Text = strQuery.Insert(Me.txtQuery.SelectionStart, " AND ")
-        Me.txtQuery.SelectionStart = Me.txtQuery.SelectionStart + 5
+        Me.txtQuery.Text = strQuery.Insert(intCaret, " AND ")
+        Me.txtQuery.SelectionStart = intCaret + 5
         Me.txtQuery.Update()
     End Sub
 
     Private Sub cmdOr_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdOr.Click
         Dim strQuery As String = txtQuery.Text
-        Me.txtQuery.Text = strQuery.Insert(Me.txtQuery.SelectionStart, " OR ")
-        Me.txtQuery.SelectionStart = Me.txtQuery.SelectionStart + 4
+        Dim intCaret As Integer = Me.txtQuery.SelectionStart
+        Me.txtQuery.Text = strQuery.Insert(intCaret, " OR ")
+        Me.txtQuery.SelectionStart = intCaret + 4
         Me.txtQuery.Update()
     End Sub
 
@@ -474,10 +476,11 @@ Public Class DataExplorerForm
 
             Try
                 Me.Cursor = Cursors.AppStarting
-                ' SetNewLayer shows its own messages for query and copy errors. The Catch here
-                ' handles anything raised outside those.
-                SetNewLayer(cboLayerName.Text, txtQuery.Text, strNewLayerName)
+                ' SetNewLayer shows its own messages for query and copy errors and then returns
+                ' False. The Catch here handles anything raised outside those.
+                Dim booSaved As Boolean = SetNewLayer(cboLayerName.Text, txtQuery.Text, strNewLayerName)
                 Me.Cursor = Cursors.Default
+                If Not booSaved Then Return
             Catch ex As Exception
                 Me.Cursor = Cursors.Default
                 AppUtil.reportException(ex, "An error occurred while saving the query result.", _
@@ -566,7 +569,7 @@ Public Class DataExplorerForm
     ''' Selects features on the named layer and fills the Selected statistics. A non-empty
     ''' strConcatQuery is used as the where clause as is, and intMax and intMin are then ignored.
     ''' Otherwise the clause is an inclusive range, e.g. min 10 and max 250.5 on POP gives "POP
-    ''' &gt;= 10 and POP &lt;= 250.5". Any failure is caught and ends the call without a message.
+    ''' &gt;= 10 and POP &lt;= 250.5". Any failure is caught, shown in a message and ends the call.
     ''' </summary>
     Public Sub AttributeQuery(ByVal strlayername As String, ByVal strFieldName As String, ByVal intMax As Double, ByVal intMin As Double, Optional ByVal strConcatQuery As String = "")
         Dim pQueryFilter As IQueryFilter = New QueryFilter
@@ -617,6 +620,8 @@ Public Class DataExplorerForm
             If pCursor IsNot Nothing Then If System.Runtime.InteropServices.Marshal.IsComObject(pCursor) Then System.Runtime.InteropServices.Marshal.FinalReleaseComObject(pCursor)
 
         Catch ex As Exception
+            MsgBox("An error occurred processing the query. " & vbCrLf & _
+                   "Cause: " & ex.Message, MsgBoxStyle.Critical, "Query Error")
         End Try
 
     End Sub
@@ -644,6 +649,7 @@ Public Class DataExplorerForm
                 pRow = pCursor.NextRow
             Else
                 MsgBox("The selected field contains null values, therefore it can not be displayed by the histogram.", MsgBoxStyle.Information, "Null Value Encountered")
+                If Not pCursor Is Nothing Then If System.Runtime.InteropServices.Marshal.IsComObject(pCursor) Then System.Runtime.InteropServices.Marshal.FinalReleaseComObject(pCursor)
                 Return False
             End If
         Loop
@@ -1027,7 +1033,7 @@ Public Class DataExplorerForm
 
     End Sub
 
-    Private Sub SetNewLayer(ByVal strLayerName As String, ByVal strQuery As String, ByVal strNewLayerName As String)
+    Private Function SetNewLayer(ByVal strLayerName As String, ByVal strQuery As String, ByVal strNewLayerName As String) As Boolean
 
         Dim pCurrentFeatureLayer As IGeoFeatureLayer
         Dim pOldFeatureLayer As IGeoFeatureLayer
@@ -1056,7 +1062,7 @@ Public Class DataExplorerForm
             MsgBox("An error occurred processing the query. " & vbCrLf & _
                "Please make sure the syntax is correct. " & vbCrLf & _
                "Cause: " & exp.Message, MsgBoxStyle.Critical, "Query Error")
-            Exit Sub
+            Return False
         End Try
 
         Try
@@ -1083,10 +1089,11 @@ Public Class DataExplorerForm
             MsgBox("An error occurred copying the feature class. " & vbCrLf & _
                    "Cause: " & exp.Message, MsgBoxStyle.Critical, "Query Error")
             Me.Show()
-            Exit Sub
+            Return False
         End Try
 
-    End Sub
+        Return True
+    End Function
 
     Public Sub MakeSelection(ByVal pLayer As IFeatureLayer, ByVal strWhereClause As String)
         Dim pTable As ESRI.ArcGIS.Geodatabase.ITable

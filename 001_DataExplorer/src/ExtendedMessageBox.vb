@@ -52,6 +52,7 @@ Public Class ExtendedMessageBox
         End With
         'Display the window
         emb.ShowDialog()
+        emb.Dispose()
     End Sub
 
 #Region " Ctrl's "

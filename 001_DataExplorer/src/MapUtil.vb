@@ -311,12 +311,12 @@ Public Class MapUtil
         Try
             pMxDoc = DirectCast(pApp.Document, IMxDocument)
             pMap = pMxDoc.FocusMap
-            pEnumLyr = pMap.Layers(Nothing, True) 'feature classes
+            pEnumLyr = pMap.Layers(pUID, True) 'feature classes
             pEnumLyr.Reset()
             pLayer = pEnumLyr.Next
 
-            ' The first layer with an exactly equal name wins, in the map's nested layer order.
-            ' Nothing means no layer has that name.
+            ' The first layer of the requested type with an exactly equal name wins, in the map's
+            ' nested layer order. Nothing means no layer of that type has that name.
             Do Until pLayer Is Nothing
                 If pLayer.Name = strLayerName Then
                     Return pLayer
@@ -347,7 +347,7 @@ Public Class MapUtil
 
         Try
 
-            pEnumLyr = pMap.Layers(Nothing, True) 'feature classes
+            pEnumLyr = pMap.Layers(pUID, True) 'feature classes
             pEnumLyr.Reset()
             pLayer = pEnumLyr.Next
 
@@ -421,9 +421,11 @@ Public Class MapUtil
             pMxDoc = DirectCast(pApp.Document, IMxDocument)
             pMap = pMxDoc.FocusMap
 
-            ' An empty name returns Nothing without a lookup.
+            ' An empty name returns Nothing without a lookup, and a name not in the map returns
+            ' Nothing without a message.
             If Len(strFeatureName) > 0 Then
                 pFeatLayer = GetLayerByName(strFeatureName, pApp, DataExplorer.MapUtil.enumLayerType.Vector)
+                If pFeatLayer Is Nothing Then Return Nothing
                 Dim sTmp As String = getFeatureLayerFileName(pFeatLayer)
 
                 ' FinalReleaseComObject frees the shared runtime wrapper. Any other managed
@@ -558,8 +560,11 @@ Public Class MapUtil
             .OverwriteOutput = True
             .AddOutputsToMap = False 'addoutput in my toolbox causes null reference exception
         End With
-        gp.Execute(toolName, parameters, Nothing)
-        If System.Runtime.InteropServices.Marshal.IsComObject(gp) Then System.Runtime.InteropServices.Marshal.FinalReleaseComObject(gp)
+        Try
+            gp.Execute(toolName, parameters, Nothing)
+        Finally
+            If System.Runtime.InteropServices.Marshal.IsComObject(gp) Then System.Runtime.InteropServices.Marshal.FinalReleaseComObject(gp)
+        End Try
 
     End Sub
 

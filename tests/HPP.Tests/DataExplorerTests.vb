@@ -201,6 +201,11 @@ Public Class DataExplorerTests
             ' The report's file dialog closed with no name.
             ESRI.ArcGIS.CatalogUI.GxDialog.Answer = Function(d) System.IO.Path.Combine(_folder, "big2.shp")
             Assert.Contains("The report is not generated because you did not specify " & vbCrLf & "a file name.", Click(form, "cmdSave", "Yes"))
+            ' The copy fails, here into a folder that is gone: its error, then no success and no report offered.
+            ESRI.ArcGIS.CatalogUI.GxDialog.Answer = Function(d) System.IO.Path.Combine(_folder, "gone", "big3.shp")
+            Dim failed As String = Click(form, "cmdSave", "No")
+            Assert.Contains("An error occurred copying the feature class.", failed)
+            Assert.DoesNotContain("successfully saved", failed)
         Finally
             ESRI.ArcGIS.CatalogUI.GxDialog.Answer = Nothing
         End Try
