@@ -309,7 +309,8 @@ Public Class PatchClasses
                 Dim listViewItem As ListViewItem
                 For Each listViewItem In lstLandCoverClasses.Items
                     ' Each class is written as one line, e.g. "3, Wetland", under the header line. A
-                    ' description holding a comma or a quote is quoted, e.g. "4, ""Marsh, wet""".
+                    ' description holding a comma or a quote is quoted as in CSV, so "Marsh, wet" stays
+                    ' one column.
                     Dim description As String = listViewItem.SubItems(1).Text
                     If description.Contains(",") OrElse description.Contains("""") Then description = """" + description.Replace("""", """""") + """"
                     writer.WriteLine(listViewItem.Text + ", " + description)
