@@ -66,29 +66,13 @@ Public Class AnalysisTests
         End Using
     End Sub
 
-    Private Shared Function Ctl(Of T As Control)(ByVal form As Form, ByVal name As String) As T
-        Return CType(form.Controls.Find(name, True).Single(), T)
-    End Function
-
     Private Shared Function Member(Of T)(ByVal form As Form, ByVal name As String) As T
         Return CType(form.GetType().GetProperty(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(form), T)
     End Function
 
-    Private Shared Sub Choose(ByVal form As Form, ByVal combo As String, ByVal item As String)
-        Dim box As ComboBox = Ctl(Of ComboBox)(form, combo)
-        box.SelectedIndex = box.FindStringExact(item)
-    End Sub
-
     Private Shared Sub Check(ByVal form As Form, ByVal box As String, Optional ByVal value As Boolean = True)
         Ctl(Of CheckBox)(form, box).Checked = value
     End Sub
-
-    Private Shared Function Click(ByVal form As Form, ByVal button As String, Optional ByVal answer As String = Nothing) As String
-        Using dialogs As New Dialogs(answer)
-            Ctl(Of Button)(form, button).PerformClick()
-            Return dialogs.All
-        End Using
-    End Function
 
     ''' <summary>The error the wizard shows beside a control.</summary>
     Private Shared Function ErrorAt(ByVal form As Form, ByVal control As String) As String
@@ -435,14 +419,11 @@ Public Class AnalysisTests
         Assert.Equal("miles", Ctl(Of ComboBox)(form, "cboDistanceUnits").Text)
         Assert.Equal("streams", Ctl(Of ListView)(form, "lstCustomAnalyses").Items(0).SubItems(1).Text)
         ' On to the output page at ArcGIS 10.0, which compares above 9.3 as a number: the KML option stays on.
-        Microsoft.Win32.Registry.SetValue("HKEY_LOCAL_MACHINE\SOFTWARE\ESRI\ArcGIS", "RealVersion", "10.0")
-        Try
+        TestData.WithArcGISVersion("10.0", Sub()
             Click(form, "cmdNext")
             Click(form, "cmdNext")
             Click(form, "cmdNext")
-        Finally
-            ArcMap.Program.WriteArcGISVersion()
-        End Try
+        End Sub)
         Assert.Equal("tabOutput", Page(form))
         Assert.True(Ctl(Of CheckBox)(form, "chkGenerateKml").Checked)
         Assert.True(Ctl(Of CheckBox)(form, "chkGenerateKml").Enabled)

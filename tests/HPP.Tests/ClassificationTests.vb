@@ -354,12 +354,7 @@ Public Class ClassificationTests
         NextPage()
         Assert.Equal("True|roads False 2 Meadow", Shown("chkApplyScenarios", "lstViewScenario"))
         ' Versions compare as numbers: 10.0 is above 9.3.
-        Microsoft.Win32.Registry.SetValue("HKEY_LOCAL_MACHINE\SOFTWARE\ESRI\ArcGIS", "RealVersion", "10.0")
-        Try
-            NextPage()
-        Finally
-            ArcMap.Program.WriteArcGISVersion()
-        End Try
+        TestData.WithArcGISVersion("10.0", Sub() NextPage())
         Assert.Equal("True|True|" & pdf, Shown("chkAddToMap", "chkGenerateReport", "txtReportFile"))
         Assert.True(Find(Of CheckBox)("chkGenerateKml").Enabled)
     End Sub

@@ -22,22 +22,6 @@ Public Class DataExplorerTests
         Return Application.OpenForms.Cast(Of Form).Last(Function(f) f.GetType().Name = "DataExplorerForm")
     End Function
 
-    Private Shared Function Ctl(Of T As Control)(ByVal form As Form, ByVal name As String) As T
-        Return CType(form.Controls.Find(name, True).Single(), T)
-    End Function
-
-    Private Shared Sub Choose(ByVal form As Form, ByVal combo As String, ByVal item As String)
-        Dim box As ComboBox = Ctl(Of ComboBox)(form, combo)
-        box.SelectedIndex = box.FindStringExact(item)
-    End Sub
-
-    Private Shared Function Click(ByVal form As Form, ByVal button As String, Optional ByVal answer As String = Nothing) As String
-        Using dialogs As New Dialogs(answer)
-            Ctl(Of Button)(form, button).PerformClick()
-            Return dialogs.All
-        End Using
-    End Function
-
     Private Function Selected(ByVal layerName As String) As Integer
         Dim layer As IFeatureSelection = CType(HPP.MapUtil.GetLayerByName(layerName, _app, HPP.MapUtil.enumLayerType.Vector), IFeatureSelection)
         Return If(layer.SelectionSet Is Nothing, 0, layer.SelectionSet.Count)

@@ -25,12 +25,7 @@ Public Class ReportTests
         Assert.False(File.Exists(kmz))
 
         ' A version that compares above "9.3" takes the conversion tool.
-        Microsoft.Win32.Registry.SetValue("HKEY_LOCAL_MACHINE\SOFTWARE\ESRI\ArcGIS", "RealVersion", "9.3.1")
-        Try
-            MapUtil.saveLayerAsKml(layer, kmz)
-        Finally
-            ArcMap.Program.WriteArcGISVersion()
-        End Try
+        TestData.WithArcGISVersion("9.3.1", Sub() MapUtil.saveLayerAsKml(layer, kmz))
         Dim kml As XDocument
         Using zip As New Compression.ZipArchive(File.OpenRead(kmz)), entry As Stream = zip.GetEntry("doc.kml").Open()
             kml = XDocument.Load(entry)

@@ -68,6 +68,25 @@ Public Class Dialogs
     End Sub
 End Class
 
+''' <summary>A form's controls found by name, used as a user would.</summary>
+Public Module FormControls
+    Public Function Ctl(Of T As Control)(ByVal form As Form, ByVal name As String) As T
+        Return CType(form.Controls.Find(name, True).Single(), T)
+    End Function
+
+    Public Sub Choose(ByVal form As Form, ByVal combo As String, ByVal item As String)
+        Dim box As ComboBox = Ctl(Of ComboBox)(form, combo)
+        box.SelectedIndex = box.FindStringExact(item)
+    End Sub
+
+    Public Function Click(ByVal form As Form, ByVal button As String, Optional ByVal answer As String = Nothing) As String
+        Using dialogs As New Dialogs(answer)
+            Ctl(Of Button)(form, button).PerformClick()
+            Return dialogs.All
+        End Using
+    End Function
+End Module
+
 ''' <summary>Small data sets written in a temporary folder, and the ArcMap stand-in holding them.</summary>
 Public Class TestData
     Public Shared Function NewFolder() As String
@@ -101,6 +120,16 @@ Public Class TestData
         ArcMap.Program.WriteArcGISVersion()
         Return HostApplication.Create(files)
     End Function
+
+    ''' <summary>Runs action with another ArcGIS version in the registry, then writes back the start program's.</summary>
+    Public Shared Sub WithArcGISVersion(ByVal version As String, ByVal action As Action)
+        Microsoft.Win32.Registry.SetValue("HKEY_LOCAL_MACHINE\SOFTWARE\ESRI\ArcGIS", "RealVersion", version)
+        Try
+            action()
+        Finally
+            ArcMap.Program.WriteArcGISVersion()
+        End Try
+    End Sub
 End Class
 
 ''' <summary>The PDF reports and the report viewer, read back as a user would.</summary>
