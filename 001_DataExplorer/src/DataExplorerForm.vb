@@ -89,14 +89,14 @@ Public Class DataExplorerForm
         Me.m_pMxDoc = Me.m_pApplication.Document
         Me.m_pMap = Me.m_pMxDoc.FocusMap
 
-        Dim pRBGColor As ESRI.ArcGIS.Display.IRgbColor
-        pRBGColor = MapUtil.ReturnMapSelectionColor(Me.m_pApplication)
+        Dim pRGBColor As ESRI.ArcGIS.Display.IRgbColor
+        pRGBColor = MapUtil.ReturnMapSelectionColor(Me.m_pApplication)
         ' An upper bound of 3 gives four slots, of which only 0 to 2 are set. They hold red, green
         ' and blue of the map selection color, used for the clicked bar and the histogram.
         ReDim Me.m_intColors(3)
-        Me.m_intColors(0) = pRBGColor.Red
-        Me.m_intColors(1) = pRBGColor.Green
-        Me.m_intColors(2) = pRBGColor.Blue
+        Me.m_intColors(0) = pRGBColor.Red
+        Me.m_intColors(1) = pRGBColor.Green
+        Me.m_intColors(2) = pRGBColor.Blue
 
         ' esriGeometryAny lists feature layers of every geometry type.
         MapUtil.AddFeatureLayerToComboBox(Me.cboLayerName, m_pMap, ESRI.ArcGIS.Geometry.esriGeometryType.esriGeometryAny)
@@ -133,14 +133,14 @@ Public Class DataExplorerForm
                 ' as selected.
                 For Each pOldDtPnt As DataPoint In chrtHistogram.Series(0).Points
                     pOldDtPnt.BackGradientEndColor = Color.Black
-                    pOldDtPnt.BackHatchStyle = 0
+                    pOldDtPnt.BackHatchStyle = ChartHatchStyle.None
                     pOldDtPnt.BorderWidth = 1
                 Next
 
                 Dim pDtPnt As DataPoint = chrtHistogram.Series(0).Points(result.PointIndex)
 
                 pDtPnt.BackGradientEndColor = Color.FromArgb(m_intColors(0), m_intColors(1), m_intColors(2))
-                pDtPnt.BackHatchStyle = 40
+                pDtPnt.BackHatchStyle = ChartHatchStyle.Percent90
                 pDtPnt.BorderWidth = 1
 
                 ' The tooltip holds the full category text, while the axis label may be cut to six
@@ -427,7 +427,7 @@ Public Class DataExplorerForm
 
             For Each pOldDtPnt As DataPoint In chrtHistogram.Series(0).Points
                 pOldDtPnt.BackGradientEndColor = Color.Black
-                pOldDtPnt.BackHatchStyle = 0
+                pOldDtPnt.BackHatchStyle = ChartHatchStyle.None
                 pOldDtPnt.BorderWidth = 1
             Next
         End If
@@ -556,9 +556,7 @@ Public Class DataExplorerForm
     End Sub
 
     Private Sub btnHelp_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnHelp.Click
-        Dim uri As Uri = Nothing
-
-        AppUtil.displayHelp(uri)
+        AppUtil.displayHelp(Nothing)
 
     End Sub
 #End Region
@@ -567,11 +565,11 @@ Public Class DataExplorerForm
 
     ''' <summary>
     ''' Selects features on the named layer and fills the Selected statistics. A non-empty
-    ''' strConcatQuery is used as the where clause as is, and intMax and intMin are then ignored.
+    ''' strConcatQuery is used as the where clause as is, and dblMax and dblMin are then ignored.
     ''' Otherwise the clause is an inclusive range, e.g. min 10 and max 250.5 on POP gives "POP
     ''' &gt;= 10 and POP &lt;= 250.5". Any failure is caught, shown in a message and ends the call.
     ''' </summary>
-    Public Sub AttributeQuery(ByVal strlayername As String, ByVal strFieldName As String, ByVal intMax As Double, ByVal intMin As Double, Optional ByVal strConcatQuery As String = "")
+    Public Sub AttributeQuery(ByVal strlayername As String, ByVal strFieldName As String, ByVal dblMax As Double, ByVal dblMin As Double, Optional ByVal strConcatQuery As String = "")
         Dim pQueryFilter As IQueryFilter = New QueryFilter
 
         Try
@@ -591,7 +589,7 @@ Public Class DataExplorerForm
             If strConcatQuery.Length > 0 Then   'See if the query has been provided
                 strQuery = strConcatQuery
             Else
-                strQuery = strFieldName & " >= " & intMin & " and " & strFieldName & " <= " & intMax
+                strQuery = strFieldName & " >= " & dblMin & " and " & strFieldName & " <= " & dblMax
             End If
             ' Kept for the Add Selection to Query button, which appends this clause to the query
             ' box.
@@ -822,7 +820,6 @@ Public Class DataExplorerForm
     Private Sub FillStats(ByVal pLayer As IFeatureLayer, ByVal strFieldName As String, Optional ByVal pQueryFilter As IQueryFilter = Nothing)
         Dim pStatResults As IStatisticsResults = Nothing
         Dim pStatistic As IDataStatistics = New DataStatistics
-        Dim pFeatureLayer As IFeatureLayer
         Dim dblValues() As Decimal = Nothing
         Dim pRow As IRow
         Dim pSelectionCursor As ICursor
@@ -832,8 +829,7 @@ Public Class DataExplorerForm
 
         Dim hasSelectedFeatures As Integer
         'Cast into a table and determine the field index
-        pFeatureLayer = pLayer
-        Dim pTable As ITable = pFeatureLayer
+        Dim pTable As ITable = pLayer
 
         Dim intFieldIndex As Integer = pTable.FindField(strFieldName)
 

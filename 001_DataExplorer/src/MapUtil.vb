@@ -78,7 +78,7 @@ Public Class MapUtil
                             pGxFilterColl.AddFilter(pGxFilter, True)
                         ' The FGDB filter is added with True, so it is the default even though
                         ' shapefiles are listed first.
-                        Case 2 'allows selectingof FGDB or shapefiles as output
+                        Case esriBrowseType.esriBrowseFile 'allows selectingof FGDB or shapefiles as output
                             pGxFilter2 = New GxFilterFGDBFeatureClasses
                             pGxFilter = New GxFilterShapefiles
                             pGxFilterColl.AddFilter(pGxFilter, False)
