@@ -393,20 +393,20 @@ Public Class HabitatAnalysis
                             Dim pFeatCursor = _pHabitatFeatureClass.Search(pSpatialFilter, False)
                             Dim pNeighborFeature = pFeatCursor.NextFeature
                             While Not (pNeighborFeature Is Nothing)
-                                Dim nearestNeighbor = pNeighborFeature.OID
-                                If (pFeature.OID <> nearestNeighbor) Then
+                                Dim neighborOID = pNeighborFeature.OID
+                                If (pFeature.OID <> neighborOID) Then
                                     Dim dist As Double
                                     ' Distances are cached by OID, so patches seen in a smaller
                                     ' window are not measured again when the window widens.
-                                    If (distances.ContainsKey(nearestNeighbor)) Then
-                                        dist = distances(nearestNeighbor)
+                                    If (distances.ContainsKey(neighborOID)) Then
+                                        dist = distances(neighborOID)
                                     Else
                                         dist = pProximityOperator.ReturnDistance(pNeighborFeature.Shape)
-                                        distances.Add(nearestNeighbor, dist)
+                                        distances.Add(neighborOID, dist)
                                     End If
                                     If (nearestID = -1 OrElse dist < nearestDistance) Then
                                         nearestDistance = dist
-                                        nearestID = nearestNeighbor
+                                        nearestID = neighborOID
                                         nearestPatchID = pNeighborFeature.Value(patchIdFld)
                                         ' A distance under 1e-10 means the patches touch. Nothing
                                         ' can be nearer, so the scan of this window stops.
@@ -546,7 +546,7 @@ Public Class HabitatAnalysis
                 }, True)
             End If
 
-            Dim imperv As Integer = _pHabitatFeatureClass.FindField("Core_Area")
+            Dim coreAreaFld As Integer = _pHabitatFeatureClass.FindField("Core_Area")
             ' coreAreaBuffer is in output units; it is converted to base units here and negated
             ' below to buffer inward.
             Dim buff As Double = _settings.coreAreaBuffer / _distanceFactor
@@ -571,9 +571,9 @@ Public Class HabitatAnalysis
                     ' The patch shrinks by buff on every side. A patch narrower than twice the
                     ' buffer shrinks to nothing and gets a core area of 0.
                     Dim pPoly As IPolygon = pTopologicalOperator.Buffer(-buff)
-                    pFeature.Value(imperv) = DirectCast(pPoly, IArea).Area() * _areaFactor
+                    pFeature.Value(coreAreaFld) = DirectCast(pPoly, IArea).Area() * _areaFactor
                 Catch
-                    pFeature.Value(imperv) = 0.0
+                    pFeature.Value(coreAreaFld) = 0.0
                 End Try
                 pFeatureCursor.UpdateFeature(pFeature)
                 pFeature = pFeatureCursor.NextFeature
@@ -848,17 +848,17 @@ Public Class HabitatAnalysis
                     If (Not pFeatCursor Is Nothing) Then
                         Dim pNeighborFeature As IFeature = pFeatCursor.NextFeature
                         While Not (pNeighborFeature Is Nothing)
-                            Dim nearestNeighbor = pNeighborFeature.OID
+                            Dim neighborOID = pNeighborFeature.OID
                             Dim dist As Double
-                            If (distances.ContainsKey(nearestNeighbor)) Then
-                                dist = distances(nearestNeighbor)
+                            If (distances.ContainsKey(neighborOID)) Then
+                                dist = distances(neighborOID)
                             Else
                                 dist = pProximityOp.ReturnDistance(pNeighborFeature.Shape)
-                                distances.Add(nearestNeighbor, dist)
+                                distances.Add(neighborOID, dist)
                             End If
                             If (nearestID = -1 OrElse dist < nearestDistance) Then
                                 nearestDistance = dist
-                                nearestID = nearestNeighbor
+                                nearestID = neighborOID
                                 ' A patch that touches or overlaps a target feature gets distance
                                 ' 0, and the scan of this window stops.
                                 If (nearestDistance < 0.0000000001) Then Exit While

@@ -898,9 +898,7 @@ Public Class HabitatAnalysisReport
     ''' records.
     ''' </summary>
     Private Sub Detail1_Format(ByVal sender As Object, ByVal e As System.EventArgs) Handles Detail1.Format
-        Dim sreport As SubReport
-        sreport = Me.sReportLandCover
-        sreport.Report = New LandClassReport
+        Me.sReportLandCover.Report = New LandClassReport
     End Sub
 
     ''' <summary>

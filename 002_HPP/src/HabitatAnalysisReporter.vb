@@ -335,17 +335,17 @@ Class HabitatAnalysisReporter
     ''' </summary>
     Private Function CalculateStatistics(ByVal strFieldName As String, ByVal strLandCoverClass As String) As IStatisticsResults
         Dim pFeatCursor As IFeatureCursor
-        Dim pDataset As IDataStatistics
+        Dim pDataStats As IDataStatistics
         Dim pQueryFilt As IQueryFilter
         pQueryFilt = New QueryFilter
         pQueryFilt.WhereClause = "Cls_Name = '" & Replace(strLandCoverClass, "'", "''") & "'"
         pFeatCursor = m_pHabFeatClass.Search(pQueryFilt, False)
-        pDataset = New DataStatistics
-        With pDataset
+        pDataStats = New DataStatistics
+        With pDataStats
             .Cursor = pFeatCursor
             .Field = strFieldName
         End With
-        CalculateStatistics = pDataset.Statistics
+        CalculateStatistics = pDataStats.Statistics
         If System.Runtime.InteropServices.Marshal.IsComObject(pFeatCursor) Then System.Runtime.InteropServices.Marshal.FinalReleaseComObject(pFeatCursor)
     End Function
     Private Function CalculateMedian(ByVal strFieldName As String, ByVal strLandCoverClass As String) As Decimal

@@ -520,9 +520,7 @@ Public Class HabitatAnalysisWizard
             ' With CloseInput set, closing the reader also closes the StreamReader.
             readerSettings.CloseInput = True
             Using r As System.Xml.XmlReader = System.Xml.XmlReader.Create(New System.IO.StreamReader(settingsFile), readerSettings)
-                Dim reimported As HabitatAnalysisSettings
-                reimported = CType(_xmlSerializer.Deserialize(r), HabitatAnalysisSettings)
-                Return reimported
+                Return CType(_xmlSerializer.Deserialize(r), HabitatAnalysisSettings)
             End Using
 
         Catch ex As Exception
