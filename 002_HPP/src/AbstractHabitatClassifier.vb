@@ -7,7 +7,7 @@ Imports ESRI.ArcGIS.Geometry
 Imports ESRI.ArcGIS.Carto
 Imports ESRI.ArcGIS.ArcMapUI
 Imports ESRI.ArcGIS.SpatialAnalyst
-Imports ESRI.ArcGIS.GeoDataBaseUI
+Imports ESRI.ArcGIS.GeoDatabaseUI
 Imports System.Text.RegularExpressions
 Imports System.Runtime.InteropServices
 
@@ -176,7 +176,7 @@ Public MustInherit Class AbstractHabitatClassifier
                 pFeatureSelection = pFeatureLayer
                 pSelectionSet = pFeatureSelection.SelectionSet
 
-                If CInt(pSelectionSet.Count) = 0 Then
+                If pSelectionSet.Count = 0 Then
                     Return Nothing
                 End If
 
@@ -346,7 +346,7 @@ Public MustInherit Class AbstractHabitatClassifier
                 progressHelper.Advance("Processing feature " & count & " of " & cntTotal & "...")
 
                 Dim pArea As ESRI.ArcGIS.Geometry.IArea = DirectCast(pFeature.Shape, ESRI.ArcGIS.Geometry.IArea)
-                Dim featureArea As Double = CDbl(pArea.Area)
+                Dim featureArea As Double = pArea.Area
 
                 ' When limitPatchSize is off, minArea stays 0 and no patch is deleted.
                 If _settings.limitPatchSize AndAlso featureArea < minArea Then

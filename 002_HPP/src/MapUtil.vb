@@ -92,13 +92,13 @@ Public Class MapUtil
                 Case esriDatasetType.esriDTRasterDataset
                     gxDlg.Title = "Save Raster As"
                     filter = New RasterFilter
-                    filter.format_Renamed = "TIFF"
+                    filter.format = "TIFF"
                     objectFilterColl.AddFilter(filter, True)
                     filter = New RasterFilter
-                    filter.format_Renamed = "IMAGINE Image"
+                    filter.format = "IMAGINE Image"
                     objectFilterColl.AddFilter(filter, False)
                     filter = New RasterFilter
-                    filter.format_Renamed = "GRID"
+                    filter.format = "GRID"
                     objectFilterColl.AddFilter(filter, False)
             End Select
             ' DoModalSave returns False on cancel, which ends the loop and returns Nothing. Any
@@ -192,10 +192,10 @@ Public Class MapUtil
             pGxDialog.Title = (strTitle)
             Dim pEnumGX As ESRI.ArcGIS.Catalog.IEnumGxObject = Nothing
             Dim pGxObject As ESRI.ArcGIS.Catalog.IGxObject = Nothing
-            Dim int As Integer = 0
+            Dim hParentHwnd As Integer = 0
             ' Without a form, the dialog gets 0 as its parent window.
-            If Not frm Is Nothing Then int = frm.Handle.ToInt32
-            If pGxDialog.DoModalOpen(int, pEnumGX) Then
+            If Not frm Is Nothing Then hParentHwnd = frm.Handle.ToInt32
+            If pGxDialog.DoModalOpen(hParentHwnd, pEnumGX) Then
                 ' Only the first selected item is used.
                 pGxObject = pEnumGX.Next
                 Dim pDataset As ESRI.ArcGIS.Geodatabase.IDataset = CType(pGxObject, ESRI.ArcGIS.Catalog.IGxDataset).Dataset
@@ -409,8 +409,6 @@ Public Class MapUtil
         End Try
     End Function
     Public Shared Function ConvertEnvelopeToPolygon(ByVal envelope As IEnvelope) As IPolygon
-        Dim pRetGeom As IPolygon = Nothing
-
         Dim pSegColl As ISegmentCollection = New PolygonClass
         pSegColl.SetRectangle(envelope)
         Dim pPolygon As IPolygon
@@ -418,8 +416,7 @@ Public Class MapUtil
         ' SetRectangle gives a four-sided ring; simplifying makes it a valid polygon while keeping
         ' its from and to points.
         pPolygon.SimplifyPreserveFromTo()
-        pRetGeom = pPolygon
-        Return pRetGeom
+        Return pPolygon
     End Function
     Public Shared Function IsLayerInMap(ByVal map As IMap, ByVal layerName As String) As Boolean
         Dim bRet As Boolean = False
@@ -1116,14 +1113,14 @@ Public Class MapUtil
             Dim pPropertySet As IPropertySet : pPropertySet = pMetaName.Metadata
 
             Dim pXMLPropSet2 As IXmlPropertySet2 : pXMLPropSet2 = pPropertySet
-            Dim xmlDoc3 As String : xmlDoc3 = pXMLPropSet2.GetXml("")
+            Dim strTemplateXml As String : strTemplateXml = pXMLPropSet2.GetXml("")
 
             Dim pMetadata As IMetadata : pMetadata = pDataName
             Dim pXMLPropertySet As IXmlPropertySet : pXMLPropertySet = CType(pMetadata.Metadata, ESRI.ArcGIS.Geodatabase.IXmlPropertySet)
             Dim pXmlPropertySet2 As ESRI.ArcGIS.Geodatabase.IXmlPropertySet2 : pXmlPropertySet2 = CType(pXMLPropertySet, ESRI.ArcGIS.Geodatabase.IXmlPropertySet2)
             ' The template replaces the data source's existing metadata in full; the entries below
             ' then override parts of it.
-            pXmlPropertySet2.SetXml(xmlDoc3)
+            pXmlPropertySet2.SetXml(strTemplateXml)
 
             'Update some metadata pointers
             With pXmlPropertySet2
@@ -1178,7 +1175,6 @@ Public Class MapUtil
     Public Shared Function ReturnPatchMetadata(ByVal xmlPatchSettings As HabitatClassificationSettings) As String
         Dim sb As New Text.StringBuilder()
 
-        Dim Metadata As String
         Dim strIntro As String = "The Habitat Priority Planner, an ESRI ArcGIS-based tool, was used in the creation of this dataset.  The following list the settings used in the tool when the dataset was created. "
         Try
             With sb
@@ -1219,8 +1215,7 @@ Public Class MapUtil
             Else
                 sb.AppendLine("None selected")
             End If
-            Metadata = sb.ToString
-            Return Metadata
+            Return sb.ToString
         Catch
             Return "Metadata not available: Error occurred while creating metadata."""
         End Try
@@ -1230,7 +1225,6 @@ Public Class MapUtil
     Public Shared Function ReturnAnalyzedPatchMetadata(ByVal xmlPatchSettings As HabitatAnalysisSettings) As String
         Dim sb As New Text.StringBuilder()
 
-        Dim Metadata As String
         Dim strIntro As String = "The Habitat Priority Planner, an ESRI ArcGIS-based tool, was used in the creation of this dataset.  The following list the settings used in the tool when the dataset was created. "
         Try
             With sb
@@ -1270,8 +1264,7 @@ Public Class MapUtil
                 End If
 
             End With
-            Metadata = sb.ToString
-            Return Metadata
+            Return sb.ToString
         Catch ex As Exception
             Return "Metadata not available: Error occurred while creating metadata."
         End Try

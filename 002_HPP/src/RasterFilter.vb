@@ -7,11 +7,11 @@ Imports ESRI.ArcGIS.Catalog
 Public Class RasterFilter
     Implements IGxObjectFilter
 
-    Public format_Renamed As String
+    Public format As String
 
     Public ReadOnly Property Name() As String Implements IGxObjectFilter.Name
         Get
-            Return format_Renamed
+            Return format
         End Get
     End Property
 End Class

@@ -256,7 +256,7 @@ Public Class RasterHabitatClassifier
         Try
             Dim pLayer As ILayer = MapUtil.GetLayerByName(changeScenario.layerName, _app, MapUtil.enumLayerType.Vector)
             Dim pLayerF As IFeatureLayer = TryCast(pLayer, IFeatureLayer)
-            Dim iLCVField As Double = changeScenario.classValue
+            Dim dScenarioClassValue As Double = changeScenario.classValue
             Dim pTarget As IFeatureClass = Nothing
             If changeScenario.useSelected Then
                 Dim strDissPoly As String = "SelectedFeat"
@@ -289,7 +289,7 @@ Public Class RasterHabitatClassifier
                 ' Every value in the attribute table is mapped to the scenario's class, so the
                 ' remap paints the whole masked area. The raster needs an attribute table with a
                 ' Value field and at least one row, because FindField is read from the first row.
-                numberRemap.MapValue(CInt(pRow.Value(ifield)), CInt(iLCVField))
+                numberRemap.MapValue(CInt(pRow.Value(ifield)), CInt(dScenarioClassValue))
                 pRow = pCursor.NextRow()
             End While
             If Marshal.IsComObject(pCursor) Then Marshal.FinalReleaseComObject(pCursor)
@@ -537,11 +537,10 @@ Public Class RasterHabitatClassifier
             If (Not _progressor Is Nothing) Then _progressor.Advance("Generating unions of link and region polygons...")
             Try
                 Const UNION_ANALYSIS As String = "Union_analysis"
-                Dim workspace_name As String = WorkspaceName
                 MapUtil.execGeoProcess(UNION_ANALYSIS, _
-                                        "'" + workspace_name + "\" + FileName + "_value'; " + _
-                                        "'" + workspace_name + "\" + FileName + "_link'", _
-                                        workspace_name + "\" + FileName + "_union", "All", "0.001", _
+                                        "'" + WorkspaceName + "\" + FileName + "_value'; " + _
+                                        "'" + WorkspaceName + "\" + FileName + "_link'", _
+                                        WorkspaceName + "\" + FileName + "_union", "All", "0.001", _
                                         Nothing, Nothing, Nothing, Nothing, Nothing, Nothing)
 
                 pUnionFC = CType(pWksp, IFeatureWorkspace).OpenFeatureClass(FileName + "_union")
@@ -631,7 +630,7 @@ Public Class RasterHabitatClassifier
             Dim pRasEnv As IRasterAnalysisEnvironment = pReclassOp
             pRasEnv.OutWorkspace = (_rasterEnvi.OutWorkspace)
             Dim pNumRemap As INumberRemap = New NumberRemap
-            Dim iReclassed As IRaster
+            Dim pReclassed As IRaster
             Dim i As Integer
             ' Only classes flagged for reclassification are put into the remap; the other classes
             ' are not habitat and become no data.
@@ -641,8 +640,8 @@ Public Class RasterHabitatClassifier
                 End If
             Next
             Dim pRemap As IRemap = pNumRemap
-            iReclassed = pReclassOp.ReclassByRemap(pGeoDs, pRemap, True)
-            Return iReclassed
+            pReclassed = pReclassOp.ReclassByRemap(pGeoDs, pRemap, True)
+            Return pReclassed
         Catch ex As Exception
             Throw New Exception("An error occurred while reclassifying raster layer because: " & ex.Message, ex)
         End Try
