@@ -120,9 +120,7 @@ Public Class PatchClasses
                     cbxNameField.SelectedIndex = -1
                 End If
             End If
-            Dim v2n As SortedDictionary(Of Integer, String) = lookupTable.valueNames
-
-            Me.updateValueNames(v2n)
+            Me.updateValueNames(lookupTable.valueNames)
 
             btnCompileFromAttributeTable.Enabled = True
             btnLoadFromLookupTable.Enabled = True

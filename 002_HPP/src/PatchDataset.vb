@@ -142,13 +142,13 @@ Public Class PatchDataset
         If landCoverDataset Is Nothing OrElse optMapViewExtent.Checked <> True Then
             bGood = True
         Else
-            Dim esxe As IActiveView
+            Dim pActiveView As IActiveView
             Dim eslayer As ILayer
             Dim esgeodataset As IGeoDataset
             Dim ieRasterProps As IRasterProps
             Dim rectRasterProps As IEnvelope
 
-            esxe = _wizard.map
+            pActiveView = _wizard.map
             ' The base dataset may be a raster or a polygon layer, so all layer types are
             ' searched.
             eslayer = MapUtil.GetLayerByName(landCoverDataset, _wizard._pApp, MapUtil.enumLayerType.All)
@@ -165,15 +165,15 @@ Public Class PatchDataset
                 ' Spatial references are compared by name with Like, so *, ? and # in the map's
                 ' name act as wildcards. When the names differ, the copied envelope is projected
                 ' into the map's system before the comparison.
-                If (ieRasterProps.Extent.SpatialReference.Name Like esxe.Extent.SpatialReference.Name) = False Then
-                    rectRasterProps.Project(esxe.Extent.SpatialReference)
+                If (ieRasterProps.Extent.SpatialReference.Name Like pActiveView.Extent.SpatialReference.Name) = False Then
+                    rectRasterProps.Project(pActiveView.Extent.SpatialReference)
                 End If
 
                 ' The map view must lie entirely inside the raster, which is stricter than the
                 ' feature-layer test below. With a raster spanning X 0 to 1000, a view of X 100 to
                 ' 900 passes, while a view of X -50 to 900 fails because the raster's XMin of 0 is
                 ' greater than -50.
-                If ((rectRasterProps.YMin > esxe.Extent.YMin) OrElse (rectRasterProps.YMax < esxe.Extent.YMax)) OrElse (rectRasterProps.XMin > esxe.Extent.XMin) OrElse (rectRasterProps.XMax < esxe.Extent.XMax) Then
+                If ((rectRasterProps.YMin > pActiveView.Extent.YMin) OrElse (rectRasterProps.YMax < pActiveView.Extent.YMax)) OrElse (rectRasterProps.XMin > pActiveView.Extent.XMin) OrElse (rectRasterProps.XMax < pActiveView.Extent.XMax) Then
                     errorProvider.SetError(optMapViewExtent, "The current map extent exceeds the extent of the land cover raster." & vbCrLf & "Please zoom in or choose extent of your land cover layer.")
                     bGood = False
                 Else
@@ -186,14 +186,14 @@ Public Class PatchDataset
                 rectLayerProps = New Envelope
                 esgeodataset.Extent.QueryEnvelope(rectLayerProps)
 
-                If (esgeodataset.Extent.SpatialReference.Name Like esxe.Extent.SpatialReference.Name) = False Then
-                    rectLayerProps.Project(esxe.Extent.SpatialReference)
+                If (esgeodataset.Extent.SpatialReference.Name Like pActiveView.Extent.SpatialReference.Name) = False Then
+                    rectLayerProps.Project(pActiveView.Extent.SpatialReference)
                 End If
 
                 ' A feature layer only has to overlap the view somewhere. With a layer spanning X
                 ' 0 to 1000, a view of X 900 to 1500 passes, while a view of X 1100 to 1500 fails
                 ' because 1000 < 1100.
-                If ((rectLayerProps.YMin > esxe.Extent.YMax) OrElse (rectLayerProps.YMax < esxe.Extent.YMin)) OrElse (rectLayerProps.XMin > esxe.Extent.XMax) OrElse (rectLayerProps.XMax < esxe.Extent.XMin) Then
+                If ((rectLayerProps.YMin > pActiveView.Extent.YMax) OrElse (rectLayerProps.YMax < pActiveView.Extent.YMin)) OrElse (rectLayerProps.XMin > pActiveView.Extent.XMax) OrElse (rectLayerProps.XMax < pActiveView.Extent.XMin) Then
                     errorProvider.SetError(optMapViewExtent, "The current map view does not overlap with the land cover layer.")
                     bGood = False
                 Else
@@ -245,9 +245,9 @@ Public Class PatchDataset
                         ' If not, ask the user if wants to build a raster attribute table
                         ' for the dataset. This is an issue because much time has been
                         ' spent on the land cover datasets we received from the customer.
-                        Dim pRasterBandCollection As IRasterLayer = pLandCover
+                        Dim pRasterLayer As IRasterLayer = pLandCover
                         ' The same layer object is cast to IAttributeTable to read its table.
-                        Dim pAttributeTable As IAttributeTable = pRasterBandCollection
+                        Dim pAttributeTable As IAttributeTable = pRasterLayer
 
                         If pAttributeTable.AttributeTable Is Nothing Then
                             If MsgBox("The selected land cover dataset is a raster dataset which " & vbCrLf & _
@@ -258,7 +258,7 @@ Public Class PatchDataset
                                 Try
                                     ' On success the new table is accepted without re-reading it,
                                     ' and the coordinate system checks below still run.
-                                    MapUtil.execGeoProcess("BuildRasterAttributeTable_management", pRasterBandCollection, "OVERWRITE", Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing)
+                                    MapUtil.execGeoProcess("BuildRasterAttributeTable_management", pRasterLayer, "OVERWRITE", Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing)
                                 Catch ex As Exception
                                     AppUtil.reportException(ex, "Unable to create attribute table for raster dataset.", Nothing, Nothing, Nothing)
                                     errorProvider.SetError(cbxLandCoverDataset, "Raster dataset has no attribute table.")

@@ -48,7 +48,7 @@ Public Class PatchScenarios
                 ' tryForward.
                 result(i).useSelected = CBool(item.SubItems(1).Text)
                 result(i).classValue = CInt(item.SubItems(2).Text)
-                result(i).className = CStr(item.SubItems(3).Text)
+                result(i).className = item.SubItems(3).Text
             Next
 
             Return result
@@ -220,7 +220,7 @@ Public Class PatchScenarios
             layerName = item.Text
             useSelectedFeatures = CBool(item.SubItems(1).Text)
             lclassValue = CInt(item.SubItems(2).Text)
-            lclassName = CStr(item.SubItems(3).Text)
+            lclassName = item.SubItems(3).Text
 
             ' On a miss TryGetValue sets landCoverClass to Nothing, so a match from the previous
             ' item never carries over.
