@@ -114,8 +114,7 @@ Namespace ESRI.ArcGIS.CatalogUI
                 Dim result As DialogResult = If(owner IsNot Nothing, dlg.ShowDialog(owner.FindForm()), dlg.ShowDialog())
                 If result <> DialogResult.OK Then Return Nothing
                 If filters.Count > 0 Then ObjectFilter = filters(Math.Min(Math.Max(dlg.FilterIndex, 1), filters.Count) - 1)
-                Dim path As String = dlg.FileName
-                Return path
+                Return dlg.FileName
             End Using
         End Function
 

@@ -185,10 +185,10 @@ Namespace ESRI.ArcGIS.DataSourcesGDB
             Dim cached = FileFeatureClass.FromCache(store.MainFile, store.Stamp())
             If cached IsNot Nothing Then Return cached
             Dim root As XElement = XDocument.Load(store.MainFile).Root
-            Dim shapeType = DirectCast([Enum].Parse(GetType(esriGeometryType), CStr(root.@ShapeType)), esriGeometryType)
+            Dim shapeType = DirectCast([Enum].Parse(GetType(esriGeometryType), root.@ShapeType), esriGeometryType)
             Dim sr As ISpatialReference = SpatialReferenceBase.FromWkt(CStr(root.Element("SpatialReference")))
-            Dim fc As New FileFeatureClass(store, ws, CStr(root.@Name), shapeType, sr, CInt(root.@NextOID))
-            fc.AliasName = CStr(root.@AliasName)
+            Dim fc As New FileFeatureClass(store, ws, root.@Name, shapeType, sr, CInt(root.@NextOID))
+            fc.AliasName = root.@AliasName
             For Each fe In root.Element("Fields").Elements("Field")
                 Dim f As New Field With {.Name = fe.@Name, .AliasName = fe.@AliasName,
                     .Type = DirectCast([Enum].Parse(GetType(esriFieldType), fe.@Type), esriFieldType),

@@ -221,16 +221,16 @@ Namespace ESRI.ArcGIS.GeoAnalyst
             fields.AddField(New Field With {.Name = "GRIDCODE", .Type = esriFieldType.esriFieldTypeInteger, .Length = 10})
             Dim fc = DirectCast(fws.CreateFeatureClass(name, fields, Nothing, Nothing, esriFeatureType.esriFTSimple, "Shape", ""), FileFeatureClass)
             Dim idIndex As Integer = fc.FindField("ID"), codeIndex As Integer = fc.FindField("GRIDCODE")
-            Dim label(g.Height - 1, g.Width - 1) As Boolean
+            Dim seen(g.Height - 1, g.Width - 1) As Boolean
             Dim n As Integer = 0
             fc.DeferWrites = True
             Try
                 For r As Integer = 0 To g.Height - 1
                     For c As Integer = 0 To g.Width - 1
                         Dim v As Double = g.Cell(r, c)
-                        If Double.IsNaN(v) OrElse label(r, c) Then Continue For
+                        If Double.IsNaN(v) OrElse seen(r, c) Then Continue For
                         If Math.Abs(v - Math.Round(v)) > 0.000001 Then Throw New ArgumentException("Only an integer raster can be converted to polygons")
-                        Dim cells = Region(g, r, c, label, False, Function(a, b) a = b)
+                        Dim cells = Region(g, r, c, seen, False, Function(a, b) a = b)
                         n += 1
                         Dim f As IFeature = fc.CreateFeature()
                         f.Shape = GeometryBase.FromNts(CellsToPolygon(g, cells), g.SpatialReference)

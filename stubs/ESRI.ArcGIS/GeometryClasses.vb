@@ -371,7 +371,7 @@ Namespace ESRI.ArcGIS.Geometry
             _xmin = Double.NaN : _ymin = Double.NaN : _xmax = Double.NaN : _ymax = Double.NaN
         End Sub
 
-        Private Shared Function Z(v As Double) As Double
+        Private Shared Function ZeroIfNaN(v As Double) As Double
             Return If(Double.IsNaN(v), 0.0, v)
         End Function
 
@@ -417,8 +417,8 @@ Namespace ESRI.ArcGIS.Geometry
                 Return If(IsEmpty, 0.0, _xmax - _xmin)
             End Get
             Set(value As Double)
-                _xmin = Z(_xmin) : _xmax = _xmin + value
-                _ymin = Z(_ymin) : _ymax = Z(_ymax)
+                _xmin = ZeroIfNaN(_xmin) : _xmax = _xmin + value
+                _ymin = ZeroIfNaN(_ymin) : _ymax = ZeroIfNaN(_ymax)
             End Set
         End Property
 
@@ -428,8 +428,8 @@ Namespace ESRI.ArcGIS.Geometry
                 Return If(IsEmpty, 0.0, _ymax - _ymin)
             End Get
             Set(value As Double)
-                _ymin = Z(_ymin) : _ymax = _ymin + value
-                _xmin = Z(_xmin) : _xmax = Z(_xmax)
+                _ymin = ZeroIfNaN(_ymin) : _ymax = _ymin + value
+                _xmin = ZeroIfNaN(_xmin) : _xmax = ZeroIfNaN(_xmax)
             End Set
         End Property
 
