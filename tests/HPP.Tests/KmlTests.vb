@@ -4,7 +4,7 @@ Imports ESRI.ArcGIS.Carto
 Imports HPP
 
 ''' <summary>The KML export of a habitat layer, behind the code's ArcGIS version check.</summary>
-Public Class ReportTests
+Public Class KmlTests
     Private ReadOnly _folder As String = TestData.NewFolder()
 
     <Fact>
